@@ -1,0 +1,28 @@
+namespace EQUO.Net.Packet
+{
+    /// <summary>
+    /// EQUOコマンド応答(C-OUTREC(0x6002)コマンド応答)送信パケットクラス
+    /// </summary>
+    public class EQUOResponceC_OUTREC
+        : EQUOResponce
+    {
+        /// <summary>
+        /// コマンドコード
+        /// </summary>
+        public const ushort COMMAND_CODE = 0x6002;
+        /// <summary>
+        /// コマンド名
+        /// </summary>
+        public const string COMMAND_NAME = "C_OUTREC";
+
+        /// <summary>
+        /// EQUOコマンドレスポンスを生成する
+        /// </summary>
+        /// <param name="grammerCheckCode">操作ルールチェックコード</param>
+        /// <param name="responceCode">EQUOコマンド実行結果</param>
+        public EQUOResponceC_OUTREC(byte grammerCheckCode, byte responceCode)
+            : base(COMMAND_CODE, COMMAND_NAME, grammerCheckCode, responceCode)
+        {
+        }
+    }
+}

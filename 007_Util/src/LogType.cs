@@ -1,0 +1,8 @@
+namespace Util
+{
+	public enum LogType
+	{
+		File = 0,
+		Event = 1,
+	}
+}
