@@ -306,7 +306,7 @@ namespace Util
 							{
 								if (!prevFileName.Equals(GetLogName(now)))
 								{
-									AllNewLog(now);
+									NewLog(now);
 								}
 								logWriter.WriteLine(sb.ToString());
 								this.logWriter.Flush();

@@ -263,21 +263,24 @@ namespace EQUO.Net
                 int delimitIndex = 0;
                 while (true)
                 {
+                    int read;
                     if(timeout != -1)
                     {
                         long oldTicks = DateTime.Now.Ticks;
                         m_netStream.ReadTimeout = restTimeout;
                         // Reading one byte at a time stops exactly at the delimiter and leaves
                         // later bytes in the stream.
-                        m_netStream.Read(buffer, 0, 1);
+                        read = m_netStream.Read(buffer, 0, 1);
                         // The budget shrinks by the elapsed milliseconds; 5000 minus a 1200 ms
                         // read leaves 3800.
                         restTimeout = restTimeout - (int)((DateTime.Now.Ticks - oldTicks) / 10000);
                     }
                     else
                     {
-                        m_netStream.Read(buffer, 0, 1);
+                        read = m_netStream.Read(buffer, 0, 1);
                     }
+                    // No byte means the device closed the connection: end as a timeout does.
+                    if (read == 0) throw new IOException("The connection was closed by the device.");
 
                     // CR then LF ends the frame; the delimiter bytes are not stored.
                     if (buffer[0] == DELIMITER[delimitIndex])
