@@ -1,0 +1,251 @@
+// Stand-in for the measuring devices (THX21, DPX21, KMX21, CTX21) that the tools reach over TCP
+// (port 2323) with the EQUO protocol: one process plays one device on the address given.
+//   EquoDevice.exe [--ip 127.0.0.1] [--port 2323] [--model DPX21|0x61] [--serial 20240001]
+//                  [--alarm 1] [--error 0x1100]
+// Commands are parsed and replies built with 002's own classes (EQUOCommandParser, EQUOResponce*).
+using System;
+using System.Collections.Generic;
+using System.Globalization;
+using System.IO;
+using System.Net;
+using System.Net.Sockets;
+using System.Text;
+using System.Threading;
+using EQUO.Net.Packet;
+
+namespace EquoDevice
+{
+    public class Device
+    {
+        // Status values of S_RS: 0 MONITOR, 1 REC, 3 SETTING_COM, 4 FTP.
+        const byte MONITOR = 0, REC = 1, SETTING_COM = 3, FTP = 4, ERROR = 7;
+
+        readonly object m_lock = new object();
+        readonly byte m_model;
+        readonly string m_serial;
+        readonly Dictionary<byte, int> m_params;
+        byte m_status = MONITOR;
+        ushort m_errorCode;
+        byte m_alarm;
+        int m_dataCount;
+        DateTime m_recStart;
+        TimeSpan m_clockOffset = TimeSpan.Zero;
+
+        public Device(byte model, string serial, byte alarm, ushort errorCode)
+        {
+            m_model = model;
+            m_serial = serial;
+            m_alarm = alarm;
+            m_errorCode = errorCode;
+            if (errorCode != 0) m_status = ERROR;
+            m_params = DefaultParams(model);
+        }
+
+        // Values valid for each model's parameter table (raw device units, before the scale factor).
+        static Dictionary<byte, int> DefaultParams(byte model)
+        {
+            int[] p;
+            switch (model)
+            {
+                case 0x60: // THX21: modes, cycle 3, alarm1 30.0/0.0, alarm2 80.0/20.0
+                    p = new[] { 2, 0, 3, 0, 4, 0, 5, 3, 6, 0, 7, 300, 8, 0, 9, 800, 10, 200 }; break;
+                case 0x61: // DPX21: alarm1 30.0/-10.0
+                    p = new[] { 2, 0, 3, 0, 4, 0, 5, 0, 6, 0, 7, 300, 8, -100 }; break;
+                case 0x62: // KMX21: 1 sensor, alarm 1000, CO2 0.555, unit offset 1
+                    p = new[] { 1, 0, 2, 1, 3, 0, 4, 0, 5, 1000, 6, 555, 7, 0, 8, 1, 9, 0 }; break;
+                default:   // CTX21: circuit/channels/range 1-based, 200.0 V, PF 1.00, 100 A, 09:00-17:00
+                    p = new[] { 2, 0, 3, 0, 4, 0, 5, 1, 6, 0, 7, 1, 8, 2000, 9, 100, 0x0A, 0, 0x0B, 100, 0x0C, 10,
+                                0x0D, 1, 0x0E, 555, 0x0F, 0, 0x14, 100000, 0x15, 0, 0x16, 9 << 8, 0x17, 0,
+                                0x18, 17 << 8, 0x19, 60, 0x1D, 0 }; break;
+            }
+            Dictionary<byte, int> d = new Dictionary<byte, int>();
+            for (int i = 0; i < p.Length; i += 2) d[(byte)p[i]] = p[i + 1];
+            return d;
+        }
+
+        // Data count grows by one per second while recording.
+        ushort DataCount()
+        {
+            int n = m_dataCount;
+            if (m_status == REC) n += (int)(DateTime.Now - m_recStart).TotalSeconds;
+            return (ushort)Math.Min(n, ushort.MaxValue);
+        }
+
+        void SetStatus(byte status)
+        {
+            m_dataCount = DataCount();
+            if (status == REC && m_status != REC) m_recStart = DateTime.Now;
+            m_status = status;
+        }
+
+        public EQUOResponce Answer(EQUOCommand cmd)
+        {
+            lock (m_lock)
+            {
+                if (cmd is EQUOCommandS_VER) return new EQUOResponceS_VER(0, 0, m_model, 1, 0, 0, m_serial);
+                if (cmd is EQUOCommandS_RS)
+                    return new EQUOResponceS_RS(0, 0, m_errorCode, m_status, DataCount(), 1, m_alarm);
+                if (cmd is EQUOCommandS_RTCR)
+                {
+                    DateTime t = DateTime.Now + m_clockOffset;
+                    return new EQUOResponceS_RTCR(0, 0, t.AddTicks(-(t.Ticks % TimeSpan.TicksPerSecond)));
+                }
+                if (cmd is EQUOCommandS_RTCW)
+                {
+                    m_clockOffset = ((EQUOCommandS_RTCW)cmd).Time - DateTime.Now;
+                    return new EQUOResponceS_RTCW(0, 0);
+                }
+                if (cmd is EQUOCommandS_R)
+                {
+                    int v;
+                    m_params.TryGetValue(((EQUOCommandS_R)cmd).ParamNo, out v);
+                    byte[] data = BitConverter.GetBytes(v);
+                    Array.Reverse(data);
+                    return new EQUOResponceS_R(0, 0, data);
+                }
+                if (cmd is EQUOCommandS_W)
+                {
+                    EQUOCommandS_W w = (EQUOCommandS_W)cmd;
+                    byte[] data = (byte[])w.Data.Clone();
+                    Array.Reverse(data);
+                    m_params[w.ParamNo] = BitConverter.ToInt32(data, 0);
+                    return new EQUOResponceS_W(0, 0);
+                }
+                if (cmd is EQUOCommandS_MODE)
+                {
+                    byte mode = ((EQUOCommandS_MODE)cmd).Mode;
+                    SetStatus(mode == 1 ? SETTING_COM : mode == 2 ? FTP : MONITOR);
+                    return new EQUOResponceS_MODE(0, 0);
+                }
+                if (cmd is EQUOCommandC_STARTREC)
+                {
+                    SetStatus(REC);
+                    return new EQUOResponceC_STARTREC(0, 0);
+                }
+                if (cmd is EQUOCommandC_STOPREC)
+                {
+                    SetStatus(MONITOR);
+                    return new EQUOResponceC_STOPREC(0, 0);
+                }
+                if (cmd is EQUOCommandC_CLRALM) { m_alarm = 0; return new EQUOResponceC_CLRALM(0, 0); }
+                if (cmd is EQUOCommandC_CLRERR)
+                {
+                    m_errorCode = 0;
+                    if (m_status == ERROR) SetStatus(MONITOR);
+                    return new EQUOResponceC_CLRERR(0, 0);
+                }
+                if (cmd is EQUOCommandC_RESET)
+                {
+                    // A restart leaves setting mode; recording stops.
+                    if (m_status != ERROR) SetStatus(MONITOR);
+                    return new EQUOResponceC_RESET(0, 0);
+                }
+                if (cmd is EQUOCommandC_OUTREC) return new EQUOResponceC_OUTREC(0, 0);
+                if (cmd is EQUOCommandC_INIT) return new EQUOResponceC_INIT(0, 0);
+                if (cmd is EQUOCommandC_UPDATE) return new EQUOResponceC_UPDATE(0, 0);
+                if (cmd is EQUOCommandT_ALARM) { m_alarm = (byte)(((EQUOCommandT_ALARM)cmd).IsOn ? 1 : 0); return new EQUOResponceT_ALARM(0, 0); }
+                if (cmd is EQUOCommandT_DISP) return new EQUOResponceT_DISP(0, 0);
+                if (cmd is EQUOCommandT_KEY) return new EQUOResponceT_KEY(0, 0, 0);
+                if (cmd is EQUOCommandT_SENSOR) return new EQUOResponceT_SENSOR(0, 0);
+                if (cmd is EQUOCommandT_SD) return new EQUOResponceT_SD(0, 0);
+                if (cmd is EQUOCommandT_POWER) return new EQUOResponceT_POWER(0, 0, 0, 300);
+                if (cmd is EQUOCommandT_SLEEP) return new EQUOResponceT_SLEEP(0, 0);
+                // N_REQ: no stored record.
+                return new EQUOResponceN_REQ(0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, new DateTime(2000, 1, 1));
+            }
+        }
+
+        // Answers one connection: one reply line per command line, until the peer closes.
+        public void Serve(TcpClient client)
+        {
+            using (client)
+            using (NetworkStream stream = client.GetStream())
+            {
+                StreamReader reader = new StreamReader(stream, Encoding.ASCII);
+                string line;
+                while ((line = ReadLine(reader)) != null)
+                {
+                    line = line.Trim();
+                    if (line.Length == 0) continue;
+                    EQUOResponce res;
+                    try
+                    {
+                        res = Answer(EQUOCommandParser.Parse(line));
+                    }
+                    catch (FormatException)
+                    {
+                        res = new EQUOResponceGrammerError(1, 0);
+                    }
+                    byte[] reply = Encoding.ASCII.GetBytes(res.ToStringData() + "\r\n");
+                    stream.Write(reply, 0, reply.Length);
+                }
+            }
+        }
+
+        static string ReadLine(StreamReader reader)
+        {
+            try { return reader.ReadLine(); }
+            catch (IOException) { return null; }
+        }
+
+        // Listens on ip:port and serves every connection on its own thread; blocks until the
+        // listener is stopped.
+        public void Run(TcpListener listener)
+        {
+            while (true)
+            {
+                TcpClient client;
+                try { client = listener.AcceptTcpClient(); }
+                catch (SocketException) { return; }
+                catch (ObjectDisposedException) { return; }
+                Thread t = new Thread(() => { try { Serve(client); } catch (Exception) { } });
+                t.IsBackground = true;
+                t.Start();
+            }
+        }
+    }
+
+    public static class Program
+    {
+        static byte ParseModel(string s)
+        {
+            switch (s.ToUpperInvariant())
+            {
+                case "THX21": return 0x60;
+                case "DPX21": return 0x61;
+                case "KMX21": return 0x62;
+                case "CTX21": return 0x63;
+            }
+            if (s.StartsWith("0x", StringComparison.OrdinalIgnoreCase)) s = s.Substring(2);
+            return byte.Parse(s, NumberStyles.HexNumber);
+        }
+
+        public static int Main(string[] args)
+        {
+            string ip = "127.0.0.1", serial = "00000001";
+            int port = 2323;
+            byte model = 0x61, alarm = 0;
+            ushort error = 0;
+            for (int i = 0; i + 1 < args.Length; i += 2)
+            {
+                string v = args[i + 1];
+                switch (args[i])
+                {
+                    case "--ip": ip = v; break;
+                    case "--port": port = int.Parse(v); break;
+                    case "--model": model = ParseModel(v); break;
+                    case "--serial": serial = v; break;
+                    case "--alarm": alarm = byte.Parse(v); break;
+                    case "--error": error = ushort.Parse(v.StartsWith("0x") ? v.Substring(2) : v, NumberStyles.HexNumber); break;
+                    default: Console.Error.WriteLine("unknown option " + args[i]); return 2;
+                }
+            }
+            TcpListener listener = new TcpListener(IPAddress.Parse(ip), port);
+            listener.Start();
+            Console.WriteLine("listening {0}:{1}", ip, port);
+            Console.Out.Flush();
+            new Device(model, serial, alarm, error).Run(listener);
+            return 0;
+        }
+    }
+}
