@@ -123,6 +123,11 @@ Public Class ESLoggerTests
         Assert.Equal(expected, p_RecNo)
     End Sub
 
+    ''' <summary>The maker and suite folder names, as mduCommon holds them.</summary>
+    Private Shared Function ModuleConst(ByVal name As String) As String
+        Return CStr(GetType(mduCommon).GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing))
+    End Function
+
     ''' <param name="markers">marker files in the program's folder, "|"-separated</param>
     ''' <param name="selectLang">SelectLang in the suite's Language.ini, or Nothing for no file</param>
     <Theory>
@@ -136,7 +141,7 @@ Public Class ESLoggerTests
             File.WriteAllText(Path.Combine(m_AppDir, m), "")
         Next
         If selectLang IsNot Nothing Then
-            Dim dir As String = Path.Combine(m_Temp, "config", "OMRON", "WaveInsES")
+            Dim dir As String = Path.Combine(m_Temp, "config", ModuleConst("C_FOLDER_OMRON"), ModuleConst("C_FOLDER_WIPES"))
             Directory.CreateDirectory(dir)
             File.WriteAllText(Path.Combine(dir, "Language.ini"), "[Language]" & vbCrLf & "SelectLang=" & selectLang & vbCrLf)
         End If
