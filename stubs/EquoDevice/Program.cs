@@ -3,6 +3,10 @@
 //   EquoDevice.exe [--ip 127.0.0.1] [--port 2323] [--model DPX21|0x61] [--serial 20240001]
 //                  [--alarm 1] [--error 0x1100]
 // Commands are parsed and replies built with 002's own classes (EQUOCommandParser, EQUOResponce*).
+// It also answers ES Master's (003) node requests in the same frames: child count 0x7001, child
+// info 0x7002, child offset 0x7003 and the measurement 0x5100 addressed to the device. A KMX21 is a
+// parent whose children (as many as its parameter 2, power sensors with Did 98, Sid 1..n) measure
+// too; a device's values are a slow wave (one minute) around a level per model and channel.
 using System;
 using System.Collections.Generic;
 using System.Globalization;
@@ -11,6 +15,7 @@ using System.Net;
 using System.Net.Sockets;
 using System.Text;
 using System.Threading;
+using EQUO.Net;
 using EQUO.Net.Packet;
 
 namespace EquoDevice
@@ -51,8 +56,8 @@ namespace EquoDevice
                     p = new[] { 2, 0, 3, 0, 4, 0, 5, 3, 6, 0, 7, 300, 8, 0, 9, 800, 10, 200 }; break;
                 case 0x61: // DPX21: alarm1 30.0/-10.0
                     p = new[] { 2, 0, 3, 0, 4, 0, 5, 0, 6, 0, 7, 300, 8, -100 }; break;
-                case 0x62: // KMX21: 1 sensor, alarm 1000, CO2 0.555, unit offset 1
-                    p = new[] { 1, 0, 2, 1, 3, 0, 4, 0, 5, 1000, 6, 555, 7, 0, 8, 1, 9, 0 }; break;
+                case 0x62: // KMX21: 2 sensors, alarm 1000, CO2 0.555, unit offset 1
+                    p = new[] { 1, 0, 2, 2, 3, 0, 4, 0, 5, 1000, 6, 555, 7, 0, 8, 1, 9, 0 }; break;
                 default:   // CTX21: circuit/channels/range 1-based, 200.0 V, PF 1.00, 100 A, 09:00-17:00
                     p = new[] { 2, 0, 3, 0, 4, 0, 5, 1, 6, 0, 7, 1, 8, 2000, 9, 100, 0x0A, 0, 0x0B, 100, 0x0C, 10,
                                 0x0D, 1, 0x0E, 555, 0x0F, 0, 0x14, 100000, 0x15, 0, 0x16, 9 << 8, 0x17, 0,
@@ -155,6 +160,63 @@ namespace EquoDevice
             }
         }
 
+        // ES Master's node requests; null for the others. 002's N_REQ (to F0 F0 F0) stays with Answer.
+        string AnswerNode(byte[] d)
+        {
+            int code = d.Length < 14 ? 0 : d[4] << 8 | d[5];
+            if (code == 0x5100 && d[7] == 0xF0) return null;
+            lock (m_lock)
+            {
+                int children = m_model == 0x62 ? m_params[2] : 0;
+                switch (code)
+                {
+                    case 0x7001: return Frame(code, new[] { (byte)children }, 12);
+                    case 0x7002: return Frame(code, new[] { m_model, d[13] }, 13);   // node n: Sid n
+                    case 0x7003: return Frame(code, new byte[] { 1 }, 12);           // nodes count from 1
+                    case 0x5100:
+                        // Block count, then one 32-byte block per node, the parent (Sid 0) first.
+                        byte[] data = new byte[1 + 32 * (children + 1)];
+                        data[0] = (byte)(children + 1);
+                        for (int n = 0; n <= children; n++) Block(data, 1 + 32 * n, n);
+                        return Frame(code, data, (byte)(0x80 | (children + 1)));
+                }
+            }
+            return null;
+        }
+
+        // Did, Sid, alarm 1 bit | value count, decimals 1 << 4 | device error, 4-byte values, RSSI.
+        void Block(byte[] data, int off, int node)
+        {
+            int count = m_model == 0x60 ? 2 : m_model == 0x63 ? Math.Max(1, Math.Min(3, m_params[7])) : 1;
+            data[off] = m_model;
+            data[off + 1] = (byte)node;
+            data[off + 2] = (byte)((m_alarm != 0 ? 0x10 : 0) | count);
+            data[off + 3] = (byte)(0x10 | (m_errorCode != 0 ? 1 : 0));
+            for (int ch = 0; ch < count; ch++)
+            {
+                byte[] v = BitConverter.GetBytes(Value(node, ch));
+                Array.Reverse(v);
+                Array.Copy(v, 0, data, off + 4 + 4 * ch, 4);
+            }
+            data[off + 24] = (byte)(node == 0 ? 0xFF : 0xC8);
+        }
+
+        // In tenths: THX21 23.5 degC and 50.0 %RH, DPX21 12.0 Pa, KMX21 150.0 W, CTX21 10.0 A, +-20%.
+        int Value(int node, int ch)
+        {
+            int level = m_model == 0x60 ? (ch == 0 ? 235 : 500) : m_model == 0x62 ? 1500 : m_model == 0x63 ? 100 : 120;
+            double phase = DateTime.Now.TimeOfDay.TotalSeconds / 60 * 2 * Math.PI + node + ch;
+            return (int)Math.Round(level * (1 + 0.2 * Math.Sin(phase)));
+        }
+
+        static string Frame(int code, byte[] data, byte size)
+        {
+            List<byte> f = new List<byte> { 0xAA, 0x55, size, 0, 0xFF, (byte)(code >> 8), (byte)code, 0, 0, 0, 0xF0, 0xF0, 0xF0, 0 };
+            f.AddRange(data);
+            f.Add(EQUONetUtil.CalcCRC(f));
+            return EQUONetUtil.ByteArrayToString(f.ToArray());
+        }
+
         // Answers one connection: one reply line per command line, until the peer closes.
         public void Serve(TcpClient client)
         {
@@ -167,16 +229,17 @@ namespace EquoDevice
                 {
                     line = line.Trim();
                     if (line.Length == 0) continue;
-                    EQUOResponce res;
+                    string res;
                     try
                     {
-                        res = Answer(EQUOCommandParser.Parse(line));
+                        byte[] data = EQUONetUtil.StringToByteArray(line);
+                        res = AnswerNode(data) ?? Answer(EQUOCommandParser.Parse(data)).ToStringData();
                     }
                     catch (FormatException)
                     {
-                        res = new EQUOResponceGrammerError(1, 0);
+                        res = new EQUOResponceGrammerError(1, 0).ToStringData();
                     }
-                    byte[] reply = Encoding.ASCII.GetBytes(res.ToStringData() + "\r\n");
+                    byte[] reply = Encoding.ASCII.GetBytes(res + "\r\n");
                     stream.Write(reply, 0, reply.Length);
                 }
             }

@@ -438,7 +438,7 @@ namespace EnergyViewer.Common {
                         //時
                         axis.ValueLabels.Add(xparam.XData[i],"");
                     } else if (xparam.GraphState.RangeState ==  GraphState.Range.Date
-                                && xparam.GraphState.DateRangeState == GraphState.DateRange.Hal
+                                && xparam.GraphState.DateRangeState == GraphState.DateRange.Date30
                                 && i % 2 > 0) {
                         //日
                         axis.ValueLabels.Add(xparam.XData[i],"");
@@ -471,12 +471,9 @@ namespace EnergyViewer.Common {
                 if (i == 2) {
                     axis = this.chart.ChartArea.AxisY2;
                 }
-                // The axis state is picked by compass, not by AxisY or AxisY2. SetGraphGroup may
-                // have swapped the compasses, so AxisY can be showing the right-hand state.
-                if(axis.Compass == C1.Win.C1Chart.CompassEnum.West)
-                    axisData = topParam.GraphState.AxisStateList[0];
-                else
-                    axisData = topParam.GraphState.AxisStateList[1];
+                // The axis state follows the axis object (group 0 is drawn against AxisY, group 1
+                // against AxisY2), also when SetGraphGroup has swapped their sides.
+                axisData = topParam.GraphState.AxisStateList[i - 1];
                 
                 axis.Text = axisData.Unit;
                 axis.IsLogarithmic = axisData.IsLog;
@@ -640,7 +637,7 @@ namespace EnergyViewer.Common {
                 };                
             } else if (graphParam.GraphState.RangeState ==  GraphState.Range.Date) {
                 //日
-                if (graphParam.GraphState.DateRangeState == GraphState.DateRange.Hal) {//2時間
+                if (graphParam.GraphState.DateRangeState == GraphState.DateRange.Date30) {//2時間
                     // There are 48 points at half-hour steps. CreateY maps each pair back to one
                     // hour row.
                     graphParam.XData = new double[] {
@@ -696,7 +693,7 @@ namespace EnergyViewer.Common {
                 dt = graphParam.GraphDB.DtHourly;
                 setupagekey = "minute";
             } else if (graphParam.GraphState.RangeState ==  GraphState.Range.Date) {
-                if (graphParam.GraphState.DateRangeState == GraphState.DateRange.Hal) {
+                if (graphParam.GraphState.DateRangeState == GraphState.DateRange.Date30) {
                     dt = graphParam.GraphDB.DtDaily30; 
                     msecKey = "time_type";
                 } else {
@@ -735,7 +732,7 @@ namespace EnergyViewer.Common {
                     double setupTime = graphParam.XData[i];
                     double setupMsec = 0;
                     //日毎(２時間単位)のﾃﾞｰﾀ取り扱いのためのcheck
-                    if (graphParam.GraphState.RangeState ==  GraphState.Range.Date && graphParam.GraphState.DateRangeState == GraphState.DateRange.Hal) {
+                    if (graphParam.GraphState.RangeState ==  GraphState.Range.Date && graphParam.GraphState.DateRangeState == GraphState.DateRange.Date30) {
                         // In the half-hour daily view, X values step by 0.5. Flooring maps both
                         // halves to the same hour, so 13.5 queries hour "13".
                         setupTime = Math.Floor(setupTime);
@@ -760,15 +757,15 @@ namespace EnergyViewer.Common {
                     // "05". Minute, hour and day keys stay under 100.
                     selectStr = string.Format(selectStr,epcplaceid,placeid,channeltype,setupagekey,setupTime.ToString("00"));
                     //日毎(２時間単位)のﾃﾞｰﾀの分割のため条件追加
-                    if (graphParam.GraphState.RangeState ==  GraphState.Range.Date && graphParam.GraphState.DateRangeState == GraphState.DateRange.Hal) {//分割してる
+                    if (graphParam.GraphState.RangeState ==  GraphState.Range.Date && graphParam.GraphState.DateRangeState == GraphState.DateRange.Date30) {//分割してる
                         // The two half-hour rows of one hour are told apart by time_type. Even
                         // indexes ask for 1 and odd indexes ask for 2, so index 27 (13.5) asks for
                         // time_type 2.
                         selectStr += string.Format(" and {0} = '{1}'",msecKey,((int)i % 2) + 1);
                     }
                     //分
-                    if (graphParam.GraphState.RangeState ==  GraphState.Range.Minute && graphParam.GraphDB.MSecType != XDBGraphUtil.MSecTypes.pass) {//分割してる
-                        // The pass type adds no sub-second filter, so the query matches on the
+                    if (graphParam.GraphState.RangeState ==  GraphState.Range.Minute && graphParam.GraphDB.MSecType != XDBGraphUtil.MSecTypes.ms60) {//分割してる
+                        // The ms60 type (whole seconds) adds no sub-second filter, so the query matches on the
                         // second alone.
                         selectStr += string.Format(" and {0} = '{1}'",msecKey,setupMsec.ToString("000"));
                     }
@@ -912,9 +909,9 @@ namespace EnergyViewer.Common {
                     GraphAxisState axisState = param.GraphState.GetAxisState(datatypeid);
                     C1.Win.C1Chart.ChartGroup group = this.chart.ChartGroups[axisState.No];
 
-                    // A summary item in the Single pattern is drawn only through one total bar,
+                    // A summary item in the Sum pattern is drawn only through one total bar,
                     // placed in that item's group.
-                    if (axisState.IsSummary && param.GraphState.PatternState == GraphState.Pattern.Single) {
+                    if (axisState.IsSummary && param.GraphState.PatternState == GraphState.Pattern.Sum) {
                         coutUnitgroup = group;
                     }
 
@@ -961,7 +958,7 @@ namespace EnergyViewer.Common {
                         }
                         
                         //積算ではﾃﾞｰﾀははﾁｪｯｸ外す
-                        if (axisState.IsSummary == false || param.GraphState.PatternState != GraphState.Pattern.Single) {
+                        if (axisState.IsSummary == false || param.GraphState.PatternState != GraphState.Pattern.Sum) {
                             ds = group.ChartData.SeriesList.AddNewSeries();
                             ds.X.CopyDataIn(param.XData);
                             ds.Y.CopyDataIn(aryydata);
@@ -1038,7 +1035,7 @@ namespace EnergyViewer.Common {
             // Summary and integral lines use the fill table. Other lines use the param's line
             // table, each with its own running index.
             if (axisState.IsSummary || summary_type == Constants.SUMMARY_INTEGRAL) {
-                if (param.GraphState.PatternState == GraphState.Pattern.Single) {
+                if (param.GraphState.PatternState == GraphState.Pattern.Sum) {
                     color = param.TotalColor;
                 } else {
                     color = colortable[index % colortable.Length];

@@ -830,8 +830,9 @@ group by
             {
                 Conn.Open();
 
-                SQLiteDataReader exeRes = cmd.ExecuteReader();
-                dt.Load(exeRes);
+                // Filled through the adapter, which adds no primary key: DataTable.Load would take
+                // the S_ table's key, which lacks time_type, and drop the half-hour rows.
+                new SQLiteDataAdapter(cmd).Fill(dt);
             }
             catch (Exception)
             {

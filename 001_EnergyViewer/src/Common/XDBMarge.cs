@@ -368,6 +368,9 @@ order by year, month, date
 ";
                 cmdSrc.CommandText = sqlSrc;
 
+                // Day tables made for this source are recorded only once its transaction commits:
+                // a failed source rolls them back, and must leave no name behind.
+                var newTableNames = new List<string>();
                 using (var reader = cmdSrc.ExecuteReader())
                 {
                     using (var trans = cnnWork.BeginTransaction())
@@ -390,9 +393,9 @@ order by year, month, date
 
                                 // A date found in several sources gets one table, and rows from
                                 // each source are added to it.
-                                if (_dateTableNames.Contains(tableName) == false)
+                                if (_dateTableNames.Contains(tableName) == false && newTableNames.Contains(tableName) == false)
                                 {
-                                    _dateTableNames.Add(tableName);
+                                    newTableNames.Add(tableName);
                                     XDBFileUtil.S_Date.Create(cmdWork, tableName);
                                 }
 
@@ -402,6 +405,7 @@ order by year, month, date
                             }
                             
                             trans.Commit();
+                            _dateTableNames.AddRange(newTableNames);
                         }
                     }
                 }

@@ -173,6 +173,8 @@ namespace EnergyViewer.Forms.Controls
             //フォントスタイルの設定
             style.Font = new Font("MS UI Gothic", 12F, FontStyle.Bold);
             style.BackColor = backColor;
+            // An unset text colour is drawn transparent under Mono; black as Windows draws it.
+            style.ForeColor = Color.Black;
             //デフォルトのスタイルを変更
             StatsGrid.DefaultCellStyle = style;
 
