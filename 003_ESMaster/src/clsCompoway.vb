@@ -1,6 +1,6 @@
 ''' <summary>
 ''' Builds framed commands and checks framed responses for the active device definition
-''' p_Compoway.item(p_ActiveCompoway). A frame is STX, body, ETX, then one XOR checksum character.
+''' p_Compoway(p_ActiveCompoway). A frame is STX, body, ETX, then one XOR checksum character.
 ''' </summary>
 Public Class clsCompoway
     '---<<CORE>>--------------------------------------------------------------------------------------
@@ -246,8 +246,8 @@ fncCreateCmd_Err:
             'データの確認
             '-------------
             '  出荷時確認コマンドのフォーマット部を作成
-            For i = p_Compoway.item(p_ActiveCompoway).INFO_R.GetLowerBound(0) To p_Compoway.item(p_ActiveCompoway).INFO_R.GetUpperBound(0)
-                sBuff = sBuff & p_Compoway.item(p_ActiveCompoway).INFO_R(i)
+            For i = p_Compoway(p_ActiveCompoway).INFO_R.GetLowerBound(0) To p_Compoway(p_ActiveCompoway).INFO_R.GetUpperBound(0)
+                sBuff = sBuff & p_Compoway(p_ActiveCompoway).INFO_R(i)
             Next
 
             'フォーマットがレスポンスデータと一致するか否かを確認
@@ -336,7 +336,7 @@ fncCreateCmd_Err:
         i = 0
         Do
             ' Always sums exactly six entries, so INFO_R needs at least six.
-            Client = Client + Len(p_Compoway.item(p_ActiveCompoway).INFO_R(i))
+            Client = Client + Len(p_Compoway(p_ActiveCompoway).INFO_R(i))
             i = i + 1
         Loop While i <= 5
         StartEndPos(1) = InStr(ResBuff, EndChar)
@@ -360,7 +360,7 @@ fncCreateCmd_Err:
 
         fncRtn = False
 
-        fncRtn = fncCreateCmd(Cmd, p_Compoway.item(p_ActiveCompoway).INFO_S, EN_COMMAND.EN_COMMAND_INFO)
+        fncRtn = fncCreateCmd(Cmd, p_Compoway(p_ActiveCompoway).INFO_S, EN_COMMAND.EN_COMMAND_INFO)
 
         Return (fncRtn)
     End Function
@@ -384,7 +384,7 @@ fncCreateCmd_Err:
         Try
             Buff = ""
 
-            Client = Len(p_Compoway.item(p_ActiveCompoway).INFO_R(6))
+            Client = Len(p_Compoway(p_ActiveCompoway).INFO_R(6))
             'デバイス名(ASCII,Byte単位)を抽出
             For i = 0 To Client - 1
                 Buff = Buff + Chr(Data(i))
@@ -393,7 +393,7 @@ fncCreateCmd_Err:
 
             Buff = ""
 
-            Client = Len(p_Compoway.item(p_ActiveCompoway).INFO_R(7))
+            Client = Len(p_Compoway(p_ActiveCompoway).INFO_R(7))
             'Verを抽出
             For i = i To i + Client - 1
                 Buff = Buff + Chr(Data(i))
@@ -422,7 +422,7 @@ fncCreateCmd_Err:
 
         fncRtn = False
 
-        fncRtn = fncCreateCmd(Cmd, p_Compoway.item(p_ActiveCompoway).DEMAND_S, EN_COMMAND.EN_COMMAND_INFO)
+        fncRtn = fncCreateCmd(Cmd, p_Compoway(p_ActiveCompoway).DEMAND_S, EN_COMMAND.EN_COMMAND_INFO)
 
         Return (fncRtn)
     End Function
@@ -444,7 +444,7 @@ fncCreateCmd_Err:
         Dim fncRtn As EN_MEAS_RSLT = EN_MEAS_RSLT.ERR_MEAS
         Dim MeasVal() As Integer
 
-        ChNum = p_Compoway.item(p_ActiveCompoway).ChNum
+        ChNum = p_Compoway(p_ActiveCompoway).ChNum
         ReDim DemandValue(ChNum - 1)
         ReDim MeasVal(ChNum - 1)
         num = 0
@@ -484,17 +484,17 @@ fncCreateCmd_Err:
                 End If
 
                 '各デバイス仕様桁数を抽出
-                ChNum = p_Compoway.item(p_ActiveCompoway).ChNum
-                Dec = p_Compoway.item(p_ActiveCompoway).Dec
+                ChNum = p_Compoway(p_ActiveCompoway).ChNum
+                Dec = p_Compoway(p_ActiveCompoway).Dec
                 'エラーコードは0
                 DeviceError = 0
 
                 For Ch = 0 To ChNum - 1
                     ' DEMAND_R entries 6+2*Ch and 7+2*Ch are the skip width and value width for
                     ' channel Ch. Only their lengths are used.
-                    DataLen = Len(p_Compoway.item(p_ActiveCompoway).DEMAND_R(5 + 2 * Ch + 1))
+                    DataLen = Len(p_Compoway(p_ActiveCompoway).DEMAND_R(5 + 2 * Ch + 1))
                     DataEndPos = DataEndPos + DataLen
-                    DataLen = Len(p_Compoway.item(p_ActiveCompoway).DEMAND_R(5 + 2 * Ch + 2))
+                    DataLen = Len(p_Compoway(p_ActiveCompoway).DEMAND_R(5 + 2 * Ch + 2))
 
                     'データを抽出
                     'フロートかバイナリかで変換方法違う
@@ -504,7 +504,7 @@ fncCreateCmd_Err:
                     If ((value = "7FFFFFFE") Or (value = "7FFFFFFF")) Then
                         MeasValue(0) = 32768
                     Else
-                        Select Case p_Compoway.item(p_ActiveCompoway).Format
+                        Select Case p_Compoway(p_ActiveCompoway).Format
                             Case 0
                                 MeasValue(0) = fncASCIItoFloat(value)
                             Case Else
@@ -523,9 +523,9 @@ fncCreateCmd_Err:
                 For Ch = 0 To ChNum - 1
                     ' Node fields follow all the value fields at 6+2*ChNum+2*Ch, so DEMAND_R needs
                     ' at least 6+4*ChNum entries.
-                    DataLen = Len(p_Compoway.item(p_ActiveCompoway).DEMAND_R(5 + 2 * ChNum + 2 * Ch + 1))
+                    DataLen = Len(p_Compoway(p_ActiveCompoway).DEMAND_R(5 + 2 * ChNum + 2 * Ch + 1))
                     DataEndPos = DataEndPos + DataLen
-                    DataLen = Len(p_Compoway.item(p_ActiveCompoway).DEMAND_R(5 + 2 * ChNum + 2 * Ch + 2))
+                    DataLen = Len(p_Compoway(p_ActiveCompoway).DEMAND_R(5 + 2 * ChNum + 2 * Ch + 2))
 
                     ' Parsed as decimal. A value above 255 overflows the Byte and gives ERR_MEAS.
                     DemandValue(Ch) = CInt(Mid(Buff, DataEndPos + 1, DataLen))

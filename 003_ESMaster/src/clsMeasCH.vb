@@ -15,6 +15,7 @@ Public Class clsMeasCH
     Private m_Dcml As Byte                  '少数点位置
     Private m_Alarm(3) As Byte              'アラームデータ
     Private m_DeviceErr As Byte             'デバイスエラー
+    Private m_Demand(3) As Byte             'ノード番号
 
     Public Property CHNo() As Integer
         Get
@@ -121,6 +122,19 @@ Public Class clsMeasCH
         End Get
         Set(ByVal value As Byte)
             m_Alarm(Index) = value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' Node number read for channel Index (CompoWay replies); grows with the index written.
+    ''' </summary>
+    Public Property Demand(ByVal Index As Integer) As Byte
+        Get
+            Return m_Demand(Index)
+        End Get
+        Set(ByVal value As Byte)
+            If Index > UBound(m_Demand) Then ReDim Preserve m_Demand(Index)
+            m_Demand(Index) = value
         End Set
     End Property
 

@@ -217,7 +217,7 @@ Public Class clsMeasure
     Private Sub InitCHMeasInfo(ByVal Index As Integer)
         m_CHInfo(Index).MeasVal = Integer.MaxValue
         For I As Integer = 0 To 3
-            m_CHInfo(Index).Info(I) = 0
+            m_CHInfo(Index).Alarm(I) = 0
         Next 'I
         m_CHInfo(Index).Dcml = 0
         m_CHInfo(Index).DeviceErr = 0
@@ -491,7 +491,7 @@ Public Class clsMeasure
                             '該当のchの情報を更新する
                             m_CHInfo(chOldIndex).MeasVal = CHData(iCount).MeasVal
                             For I = 0 To 3
-                                m_CHInfo(chOldIndex).Info(I) = CHData(iCount).Info(I)
+                                m_CHInfo(chOldIndex).Alarm(I) = CHData(iCount).Alarm(I)
                             Next
                             m_CHInfo(chOldIndex).Dcml = CHData(iCount).Dcml
                             m_CHInfo(chOldIndex).DeviceErr = CHData(iCount).DeviceErr
@@ -509,7 +509,7 @@ Public Class clsMeasure
                         '未測定なのでMeasValに未計測を設定
                         m_CHInfo(chOldIndex).MeasVal = C_MEASVAL_NON
                         For I = 0 To 3
-                            m_CHInfo(chOldIndex).Info(I) = 0
+                            m_CHInfo(chOldIndex).Alarm(I) = 0
                         Next
                         m_CHInfo(chOldIndex).Dcml = 0
                         m_CHInfo(chOldIndex).DeviceErr = 0
@@ -523,7 +523,7 @@ Public Class clsMeasure
                         m_CHError(chOldIndex) = 0
                         m_CHInfo(chOldIndex).MeasVal = C_MEASVAL_HERR
                         For I = 0 To 3
-                            m_CHInfo(chOldIndex).Info(I) = 0
+                            m_CHInfo(chOldIndex).Alarm(I) = 0
                         Next
                         m_CHInfo(chOldIndex).Dcml = 0
                         m_CHInfo(chOldIndex).DeviceErr = 0
@@ -545,7 +545,7 @@ Public Class clsMeasure
                             m_CHInfo(chOldIndex).MeasVal = Integer.MaxValue
                             '測定エラーなので内容クリアと測定エラー値の設定のみ実施
                             For I = 0 To 3
-                                m_CHInfo(chOldIndex).Info(I) = 0
+                                m_CHInfo(chOldIndex).Alarm(I) = 0
                             Next
                             m_CHInfo(chOldIndex).Dcml = 0
                             m_CHInfo(chOldIndex).DeviceErr = 0
@@ -567,7 +567,7 @@ Public Class clsMeasure
                 Dim ri As Byte = .RSSI * 16 + .Dcml
                 ' Alarm is the sum of the four info flags and DeviceErr, and it must not exceed
                 ' 255.
-                Dim at As Byte = .Info(0) + .Info(1) + .Info(2) + .Info(3) + .DeviceErr
+                Dim at As Byte = .Alarm(0) + .Alarm(1) + .Alarm(2) + .Alarm(3) + .DeviceErr
                 ' CHNo is 1-based, so it must lie in 1..CHNum to address a column.
                 Dim chno As Integer = .CHNo - 1
                 BD = New BufferData(MV, ri, at)

@@ -354,7 +354,7 @@ Public Class clsTest
                     .MeasKind = i                                                            ''測定データの種類
                     ' Each element's AlarmSts must hold at least 4 entries.
                     For j = 0 To DEF_ALARM_NUM - 1
-                        .AlarmSts(j) = DevErrData(j)                             ''アラームの状態
+                        .Alarm(j) = DevErrData(j)                             ''アラームの状態
                     Next j
                     .Dcml = Dcml                                                             ''小数点位置
                     .DeviceErr = DeviceErr                                         ''デバイスエラー

@@ -62,6 +62,10 @@ Public Class frmMain
     '   備考：
     '================================================================================
     Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+        ' Mono raises Load again when the window handle is recreated (ShowInTaskbar in
+        ' DispTraytoForm); the program is initialised once.
+        If p_Server IsNot Nothing Then Exit Sub
+
         ' Raises the process priority class. A failure here does not stop startup.
         Dim blnRet As Boolean = (mduCommon.SetPriorityClass(mduCommon.GetCurrentProcess(), &H8000) <> 0)
 
@@ -515,7 +519,7 @@ Public Class frmMain
                                     TreeList(m).NodeList(nodeIdx).NodeList(childCnt - 1).ParentInfo = p_Network(j).ParentNodeInfo
                                     ' childCnt is always k + 1, so NodeList(k) is the entry just
                                     ' stored. For example, k = 0 gives childCnt 1 and index 0.
-                                    TreeList(m).NodeList(nodeIdx).NodeList(childCnt - 1).MyInfo = p_Network(j).Sensor(k)
+                                    TreeList(m).NodeList(nodeIdx).NodeList(childCnt - 1).MyInfo = p_Network(j).ChildNodeInfo(k)
                                     'ノードツリービューに追加
                                     ChildNode.Nodes.Add(TreeList(m).NodeList(nodeIdx).NodeList(k).MyInfo.Name)
                                 Next
@@ -546,6 +550,7 @@ Public Class frmMain
         Dim j As Integer
         Dim k As Integer
         Dim cnt As Integer
+        Dim Protocol As clsDevice.EN_PROTOCOL
 
         Dim ParentNode As TreeNode
 
@@ -561,14 +566,20 @@ Public Class frmMain
                 ReDim TreeList(p_DeviceKindCnt - 1)
 
 
-                ' One top-level node per device kind, with Did from p_DeviceTable(i). The name
-                ' uses p_Device(i), so p_Device needs at least p_DeviceKindCnt entries.
+                ' One top-level node per device kind, with Did from p_DeviceTable(i).
                 For i = LBound(TreeList) To UBound(TreeList)
                     'DID
                     TreeList(i).Did = p_DeviceTable(i)
 
-                    'ツリー名を作る
-                    TreeList(i).Name = fncGetTypeName(TreeList(i).Did, p_Device(i).Protocol)
+                    'ツリー名を作る（この種別の親機を持つデバイスの通信ポート区分で）
+                    Protocol = clsDevice.EN_PROTOCOL.TCPIP
+                    For j = LBound(p_Network) To UBound(p_Network)
+                        If p_Network(j).ParentNodeInfo.Did = TreeList(i).Did Then
+                            Protocol = p_Device(j).Protocol
+                            Exit For
+                        End If
+                    Next
+                    TreeList(i).Name = fncGetTypeName(TreeList(i).Did, Protocol)
 
                     'ツリービューノードの追加
 
@@ -597,12 +608,12 @@ Public Class frmMain
 
                             '親機配下に子機
                             For k = 0 To p_Network(j).ChildNodeNum - 1
-                                If TreeList(i).Did = p_Network(j).Sensor(k).Did Then
+                                If TreeList(i).Did = p_Network(j).ChildNodeInfo(k).Did Then
                                     cnt += 1
                                     ReDim Preserve TreeList(i).NodeList(cnt - 1)
                                     TreeList(i).NodeList(cnt - 1).NWNo = p_Network(j).NWNo
                                     TreeList(i).NodeList(cnt - 1).ParentInfo = p_Network(j).ParentNodeInfo
-                                    TreeList(i).NodeList(cnt - 1).MyInfo = p_Network(j).Sensor(k)
+                                    TreeList(i).NodeList(cnt - 1).MyInfo = p_Network(j).ChildNodeInfo(k)
                                     'ノードツリービューに追加
                                     ParentNode = TreeView1.Nodes(i)
                                     ParentNode.Nodes.Add(TreeList(i).NodeList(cnt - 1).MyInfo.Name)
@@ -726,9 +737,8 @@ Public Class frmMain
                         Exit For
                     End If
                 End With
-                ' j runs to ChNum inclusive, so Sensor needs ChNum + 1 entries.
-                For j = 0 To p_Network(i).ChNum
-                    With p_Network(i).Sensor(j)
+                For j = 0 To p_Network(i).ChildNodeNum - 1
+                    With p_Network(i).ChildNodeInfo(j)
 
                         If .Did = node.MyInfo.Did And .Sid = node.MyInfo.Sid Then
                             .Name = e.Label

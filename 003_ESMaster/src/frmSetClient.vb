@@ -1,4 +1,4 @@
-Imports EQUONet
+Imports EQUO.Net
 ''' <summary>
 ''' Dialog for one clsDevice. Only btnOK writes to Device, after which SetNetworkInfo copies it into
 ''' NetWork; closing by Cancel writes nothing.
@@ -68,6 +68,9 @@ Public Class frmSetClient
         ComList = Nothing
         Call VarCom.fncGetCOM(ComList)
         VarCom = Nothing
+        'COMポート一覧
+        If ComList IsNot Nothing Then Me.cmbCOM.Items.AddRange(ComList)
+        If Me.cmbCOM.Items.Count > 0 Then Me.cmbCOM.SelectedIndex = 0
 
         Me.Text = My.Resources.IDS_FRM_SETCLIENT_TITLE '3001  フォームタイトル
         Me.Font = New System.Drawing.Font(p_FontName, p_FontSize, FontStyle.Regular, GraphicsUnit.Point, p_FontGdiChar)
@@ -223,6 +226,7 @@ Public Class frmSetClient
                 Case clsDevice.EN_PROTOCOL.COM
                     ' COM devices are matched by the first four characters of Name.
                     work = Mid(.Name, 1, 4)
+                    If Me.cmbCOM.Items.Contains(.COMNum) Then Me.cmbCOM.SelectedItem = .COMNum
             End Select
 
             '機種取得は一覧の中から一致するデバイス名を表示
@@ -286,8 +290,12 @@ Public Class frmSetClient
             If Not .chkTest.Checked Then
                 'フォーマット取得
                 intFormat = .cmbFormat.SelectedIndex
-                'プロトコル取得
-                If .rdTCPIP.Checked Then
+                'プロトコル取得（コンポウェイの機種はCOM）
+                If .cmbKisyu.SelectedIndex >= 1 And .cmbKisyu.SelectedIndex <= p_Compoway.Length Then
+                    intFormat = clsDevice.EN_COM_FORMAT.CMPWF
+                    CmbProtocol = clsDevice.EN_PROTOCOL.COM
+                    p_ActiveCompoway = .cmbKisyu.SelectedIndex - 1
+                ElseIf .rdTCPIP.Checked Then
                     CmbProtocol = clsDevice.EN_PROTOCOL.TCPIP
                 Else
                     CmbProtocol = clsDevice.EN_PROTOCOL.USB
@@ -328,6 +336,10 @@ Public Class frmSetClient
             'テスト回線
             If .Protocol = clsDevice.EN_PROTOCOL.TEST Then
                 .CHNum = TestCH
+            End If
+            'COMポート
+            If .Protocol = clsDevice.EN_PROTOCOL.COM Then
+                .COMNum = Me.cmbCOM.Text
             End If
         End With
 

@@ -328,7 +328,7 @@ Module mduCommon
 
         ' Without this file, every value falls back to its default but the function still returns
         ' False, which also makes fncAppInit return False. /PORT is ignored in that case.
-        IniPath = My.Application.Info.DirectoryPath & "\" & Application.ProductName & ".config"
+        IniPath = My.Application.Info.DirectoryPath & "\" & Application.ProductName & ".exe.config"
         If System.IO.File.Exists(IniPath) Then    '設定ファイル確認
             '設定ファイル再読込
             My.Settings.Reload()
@@ -1266,7 +1266,7 @@ Module mduCommon
                         End With
 
                         '子機を構造体に格納
-                        NetWork.Child(iRtn) = ChildSenser
+                        NetWork.ChildNodeInfo(iRtn) = ChildSenser
                         'DoEvents
                         My.Application.DoEvents()
                     Next iRtn
@@ -1337,7 +1337,7 @@ Module mduCommon
                         MeasCH.Coefficient = .ParentNodeInfo.Coefficient
 
                         '計測Chに計測Chクラスを格納
-                        p_Measure.Ch(ChCnt) = MeasCH
+                        p_Measure.CHInfo(ChCnt) = MeasCH
 
                         'Ch数加算
                         ChCnt = ChCnt + 1
@@ -1348,27 +1348,27 @@ Module mduCommon
                 If .ChildNodeNum > 0 Then
                     '子機計測Ch数分インスタンス生成
                     For jRtn = 0 To .ChildNodeNum - 1
-                        If .Child(jRtn).CHNum > 0 Then
+                        If .ChildNodeInfo(jRtn).CHNum > 0 Then
                             '子機計測Ch数分インスタンス生成
-                            For kRtn = 0 To .Child(jRtn).CHNum - 1
+                            For kRtn = 0 To .ChildNodeInfo(jRtn).CHNum - 1
                                 MeasCH = New clsMeasCH
                                 '計測Chに計測NO設定
                                 MeasCH.CHNo = ChCnt + 1
                                 '計測Chにネットワーク番号設定
                                 MeasCH.NWNo = CByte(.NWNo)
                                 '計測Chにdid設定
-                                MeasCH.Did = .Child(jRtn).Did
+                                MeasCH.Did = .ChildNodeInfo(jRtn).Did
                                 '計測Chにsid設定
-                                MeasCH.Sid = .Child(jRtn).Sid
+                                MeasCH.Sid = .ChildNodeInfo(jRtn).Sid
                                 '計測Chに計測種類設定
                                 MeasCH.MeasKind = kRtn
                                 '計測Chに表示名称設定
-                                MeasCH.Name = .Child(jRtn).Name & fncGetOptionName(MeasCH.Did, MeasCH.MeasKind, p_Measure.Device(iRtn).Protocol)
+                                MeasCH.Name = .ChildNodeInfo(jRtn).Name & fncGetOptionName(MeasCH.Did, MeasCH.MeasKind, p_Measure.Device(iRtn).Protocol)
                                 '計測Chにユーザー係数設定
-                                MeasCH.Coefficient = .Child(jRtn).Coefficient
+                                MeasCH.Coefficient = .ChildNodeInfo(jRtn).Coefficient
 
                                 '計測Chに計測Chクラスを格納
-                                p_Measure.Ch(ChCnt) = MeasCH
+                                p_Measure.CHInfo(ChCnt) = MeasCH
 
                                 ChCnt = ChCnt + 1
 
@@ -1457,12 +1457,12 @@ Module mduCommon
 
                 If tmpNetwork.ChildNodeNum > 0 Then
                     For jRtn = 0 To tmpNetwork.ChildNodeNum - 1
-                        TypeName = fncGetTypeName(tmpNetwork.Child(jRtn).Did, Device(iRtn).Protocol)
-                        DeviceKindCnt(tmpNetwork.Child(jRtn).Did) += 1
-                        If tmpNetwork.Child(jRtn).NameEdit = False Then
+                        TypeName = fncGetTypeName(tmpNetwork.ChildNodeInfo(jRtn).Did, Device(iRtn).Protocol)
+                        DeviceKindCnt(tmpNetwork.ChildNodeInfo(jRtn).Did) += 1
+                        If tmpNetwork.ChildNodeInfo(jRtn).NameEdit = False Then
 
                             If Device(iRtn).Protocol = clsDevice.EN_PROTOCOL.TEST Then
-                                DevNo = CStr(DeviceKindCnt(tmpNetwork.Child(jRtn).Did))
+                                DevNo = CStr(DeviceKindCnt(tmpNetwork.ChildNodeInfo(jRtn).Did))
                             Else
                                 ' Outside TEST mode, a child's name uses the parent's last IP
                                 ' octet followed by its two-digit Sid, for example "_010_03".
@@ -1470,7 +1470,7 @@ Module mduCommon
                                 DevNo = String.Format("{0:000}", CInt(strArray(3)))
                             End If
 
-                            tmpNetwork.Child(jRtn).Name = TypeName & "_" & DevNo & "_" & String.Format("{0:00}", tmpNetwork.Child(jRtn).Sid)
+                            tmpNetwork.ChildNodeInfo(jRtn).Name = TypeName & "_" & DevNo & "_" & String.Format("{0:00}", tmpNetwork.ChildNodeInfo(jRtn).Sid)
                         End If
                     Next
                 End If

@@ -295,7 +295,7 @@ namespace ESRemoteUtility
             // 
             // tabParameterSetting
             // 
-            resources.ApplyResources(this.tabParameterSetting, this.TAB_PARAMETER);
+            resources.ApplyResources(this.tabParameterSetting, TAB_PARAMETER);
             this.tabParameterSetting.BackColor = System.Drawing.Color.Transparent;
             this.tabParameterSetting.BackgroundImage = null;
             this.tabParameterSetting.Controls.Add(this.btnReadSettings);
@@ -303,7 +303,7 @@ namespace ESRemoteUtility
             this.tabParameterSetting.Controls.Add(this.dataGridView1);
             this.tabParameterSetting.Controls.Add(this.btnWriteSettings);
             this.tabParameterSetting.Font = null;
-            this.tabParameterSetting.Name = this.TAB_PARAMETER;
+            this.tabParameterSetting.Name = TAB_PARAMETER;
             this.tabParameterSetting.UseVisualStyleBackColor = true;
             // 
             // btnReadSettings
@@ -1296,7 +1296,7 @@ namespace ESRemoteUtility
             // 
             // tabRemoteExec
             // 
-            resources.ApplyResources(this.tabRemoteExec, this.TAB_REMOTE_EXECUTE);
+            resources.ApplyResources(this.tabRemoteExec, TAB_REMOTE_EXECUTE);
             this.tabRemoteExec.BackColor = System.Drawing.Color.Transparent;
             this.tabRemoteExec.BackgroundImage = null;
             this.tabRemoteExec.Controls.Add(this.cmbMode);
@@ -1311,7 +1311,7 @@ namespace ESRemoteUtility
             this.tabRemoteExec.Controls.Add(this.groupBox1);
             this.tabRemoteExec.Controls.Add(this.dataGridView2);
             this.tabRemoteExec.Font = null;
-            this.tabRemoteExec.Name = this.TAB_REMOTE_EXECUTE;
+            this.tabRemoteExec.Name = TAB_REMOTE_EXECUTE;
             this.tabRemoteExec.UseVisualStyleBackColor = true;
             // 
             // cmbMode

@@ -103,8 +103,8 @@ namespace ESRemoteUtility
 
               // 読込有効の行の取得値と、
               // 編集後の値が異なる場合
-              if (dispTable.Rows[i][column.DataPropertyName]
-                  != sourceTable.Rows[i][column.DataPropertyName])
+              if (!Equals(dispTable.Rows[i][column.DataPropertyName],
+                  sourceTable.Rows[i][column.DataPropertyName]))
               {
                 // 更新データとして格納
                 object setData = 0;
@@ -282,7 +282,7 @@ namespace ESRemoteUtility
                 successRows) > 0)
         {
           // エラー情報取得が正常終了した場合、
-          if (0 < ErrorMessageProc(Command.ErrorGet, successRows))
+          if (0 < ErrorMessageProc(Command.WRITE_SETTINGS, successRows))
           {
             if (!Cansel_Flag)
             {

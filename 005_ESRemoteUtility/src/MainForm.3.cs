@@ -241,7 +241,7 @@ namespace ESRemoteUtility
             IEpc iepc = EPCFactory.Instance.GetEPC(emIndex);
             // EPCのパラメータチェックを実施
             Dictionary<string, object> retDict = iepc.CheckParam(datapropertyName, "", dataGridView1.Rows[row]);
-            if((EPCFactory.ResultCode)retDict["RESULT"] == EPCFactory.ResultCode.Failure_Param){
+            if((EPCFactory.ResultCode)retDict["RESULT"] == EPCFactory.ResultCode.CHECK_NONE){
                 return -2;
             }
             return 1;
@@ -388,7 +388,7 @@ namespace ESRemoteUtility
                         // columns the raw value is an index into Items instead; for example, a raw
                         // value of 2 shows Items[2].
                         Dictionary<string, object> retDict = iepc.CheckParam(dgcolumn.DataPropertyName, objGetData.ToString(), dataGridView1.Rows[rows]);
-                        if ((EPCFactory.ResultCode)retDict["RESULT"] == EPCFactory.ResultCode.Ok)
+                        if ((EPCFactory.ResultCode)retDict["RESULT"] == EPCFactory.ResultCode.CHECK_OK)
                         {
                             val = (string)retDict["VALUE"];
                             Type dgtype = dataGridView1.Columns[dgcolumn.Name].GetType();
@@ -471,7 +471,7 @@ namespace ESRemoteUtility
             {
                 int row = execute_list[jj][0];
                 //　自動補正が不可能な場合は、スキップ
-                if (CommandCheck(Command.SetTime, row) < 0)
+                if (CommandCheck(Command.TIME_ADJUSTMENT, row) < 0)
                 {
                     rs_flag = false;
                     continue;
@@ -488,7 +488,7 @@ namespace ESRemoteUtility
                     // EPC制御クラスのインスタンス化
                     EpcControl = new EPCControl(IpAddress, port_No);
                     // データ転送スレッド
-                    EpcExecuteCom(EpcControl, Command.SetTime, 0);
+                    EpcExecuteCom(EpcControl, Command.TIME_ADJUSTMENT, 0);
 
                     // 強制終了された
                     if (Cansel_Flag == true)
@@ -773,7 +773,7 @@ namespace ESRemoteUtility
                         }
                         IEpc iepc = EPCFactory.Instance.GetEPC(emIndex);
                         Dictionary<string, object> retDict = iepc.CheckParam(dgcolumn.DataPropertyName, "", dataGridView1.Rows[row_no]);
-                        if ((EPCFactory.ResultCode)retDict["RESULT"] == EPCFactory.ResultCode.Failure_Param)
+                        if ((EPCFactory.ResultCode)retDict["RESULT"] == EPCFactory.ResultCode.CHECK_NONE)
                         {
                             this.dataGridView1.Rows[row_no].Cells[dgcolumn.Name].Style.BackColor = Color.DarkGray;
                             this.dataGridView1.Rows[row_no].Cells[dgcolumn.Name].ReadOnly = true;

@@ -36,7 +36,7 @@ namespace ESRemoteUtility
                 {
                     if ((string)remoteExecTable.Rows[rows]["Error_Status"] != "")
                     {
-                        if (com == Command.Start)
+                        if (com == Command.START_RECORDING)
                         {
                             MessageBox.Show(Resources.MSG_FRMMAIN_BTN_COMMAND_START_ERR,
                                             Resources.IDS_FRM_MAIN_TEXT,
@@ -44,7 +44,7 @@ namespace ESRemoteUtility
                                             MessageBoxIcon.Warning);
                             return -1;
                         }
-                        else if (com == Command.End)
+                        else if (com == Command.STOP_RECORDING)
                         {
                             MessageBox.Show(Resources.MSG_FRMMAIN_BTN_COMMAND_STOP_ERR,
                                             Resources.IDS_FRM_MAIN_TEXT,
@@ -52,7 +52,7 @@ namespace ESRemoteUtility
                                             MessageBoxIcon.Warning);
                             return -1;
                         }
-                        else if (com == Command.Format)
+                        else if (com == Command.WRITE_TO_SD_CARD)
                         {
                             MessageBox.Show(Resources.MSG_FRMMAIN_BTN_COMMAND_SDWRITE_ERR,
                                             Resources.IDS_FRM_MAIN_TEXT,
@@ -60,7 +60,7 @@ namespace ESRemoteUtility
                                             MessageBoxIcon.Warning);
                             return -1;
                         }
-                        else if (com == Command.Refresh)
+                        else if (com == Command.CLEAR_ALARM)
                         {
                             MessageBox.Show(Resources.MSG_FRMMAIN_BTN_COMMAND_ALCLEAR_ERR,
                                             Resources.IDS_FRM_MAIN_TEXT,
@@ -68,7 +68,7 @@ namespace ESRemoteUtility
                                             MessageBoxIcon.Warning);
                             return -1;
                         }
-                        else if (com == Command.SetTime)
+                        else if (com == Command.TIME_ADJUSTMENT)
                         {
                             MessageBox.Show(Resources.MSG_FRMMAIN_BTN_COMMAND_SETTIME_ERR,
                                             Resources.IDS_FRM_MAIN_TEXT,
@@ -76,7 +76,7 @@ namespace ESRemoteUtility
                                             MessageBoxIcon.Warning);
                             return -1;
                         }
-                        else if (com == Command.KTRst)
+                        else if (com == Command.RESTART)
                         {
                             MessageBox.Show(Resources.MSG_FRMMAIN_BTN_COMMAND_RESTART_ERR,
                                             Resources.IDS_FRM_MAIN_TEXT,
@@ -84,7 +84,7 @@ namespace ESRemoteUtility
                                             MessageBoxIcon.Warning);
                             return -1;
                         }
-                        else if (com == Command.ErrRefresh)
+                        else if (com == Command.CLEAR_ERROR)
                         {
                             MessageBox.Show(Resources.MSG_FRMMAIN_BTN_COMMAND_ERRCLEAR_ERR,
                                             Resources.IDS_FRM_MAIN_TEXT,
@@ -92,7 +92,7 @@ namespace ESRemoteUtility
                                             MessageBoxIcon.Warning);
                             return -1;
                         }
-                        else if (com == Command.Update)
+                        else if (com == Command.UPDATE)
                         {
                             MessageBox.Show(Resources.MSG_FRMMAIN_BTN_UPDATE_ERR,
                                             Resources.IDS_FRM_MAIN_TEXT,
@@ -100,7 +100,7 @@ namespace ESRemoteUtility
                                             MessageBoxIcon.Warning);
                             return -1;
                         }
-                        else if (com == Command.Setting)
+                        else if (com == Command.WRITE_SETTINGS)
                         {
                             MessageBox.Show(Resources.MSG_FRMMAIN_BTN_SETWRITE_ERR,
                                             Resources.IDS_FRM_MAIN_TEXT,
@@ -108,7 +108,7 @@ namespace ESRemoteUtility
                                             MessageBoxIcon.Warning);
                             return -1;
                         }
-                        else if (com == Command.KMMode)
+                        else if (com == Command.CHANGE_KMX_MODE)
                         {
                             MessageBox.Show(Resources.MSG_FRMMAIN_BTN_COMMAND_MODECHANGE_ERR,
                                             Resources.IDS_FRM_MAIN_TEXT,
@@ -226,8 +226,8 @@ namespace ESRemoteUtility
                 {
                     continue;
                 }
-                else if ( dispTable.Rows[j][column.DataPropertyName]
-                                 != this.sourceTable.Rows[j][column.DataPropertyName])
+                else if (!Equals(dispTable.Rows[j][column.DataPropertyName],
+                                 this.sourceTable.Rows[j][column.DataPropertyName]))
                 {
                     parameterCheckList.Add(column.DataPropertyName);
                 }
@@ -721,7 +721,7 @@ namespace ESRemoteUtility
 			// Mode change replaces both the error dialog and the generic confirmation with its own
 			// dialog. dlg.Mode is copied into cmdData even when the dialog is cancelled, so
 			// callers must check the return value first.
-			if(cmd == Command.KMMode)
+			if(cmd == Command.CHANGE_KMX_MODE)
 			{
 				KmxChangeModeDlg dlg = new KmxChangeModeDlg();
 				dlg.TargetList = target;
@@ -763,7 +763,7 @@ namespace ESRemoteUtility
 			}
 			switch (cmd)
 			{
-				case Command.Start:		//記録開始
+				case Command.START_RECORDING:		//記録開始
 					// Starting a recording while any ticked row already holds recorded data asks a
 					// second time. The default button is No.
 					if (bRecordedFound == true)
@@ -779,13 +779,13 @@ namespace ESRemoteUtility
 					}
 					break;
 
-				case Command.End:		//記録停止
-				case Command.Format:	// No.2 EQUOX-55 SDFormat追加にたいする対応・・・EQUO_No2_FUNCTION追加（EQUOX-43）・
-				case Command.Refresh:	//アラームクリア
-				case Command.SetTime:	//時刻設定
+				case Command.STOP_RECORDING:		//記録停止
+				case Command.WRITE_TO_SD_CARD:	// No.2 EQUOX-55 SDFormat追加にたいする対応・・・EQUO_No2_FUNCTION追加（EQUOX-43）・
+				case Command.CLEAR_ALARM:	//アラームクリア
+				case Command.TIME_ADJUSTMENT:	//時刻設定
 					break;
 
-				case Command.KTRst:		//再起動
+				case Command.RESTART:		//再起動
 					// Restarting while any ticked row is recording asks a second time. The default
 					// button is No.
 					if (bRecordingFound == true)
@@ -801,7 +801,7 @@ namespace ESRemoteUtility
 					}
 					break;
 				
-				case Command.ErrRefresh:
+				case Command.CLEAR_ERROR:
 					break;
 				
 				default:
@@ -843,7 +843,7 @@ namespace ESRemoteUtility
 
             switch (com)
             {
-				case Command.Start:     //記録開始
+				case Command.START_RECORDING:     //記録開始
 					if (remoteExecTable.Rows[rows]["Error_Status"].ToString().Trim() != "")
 					{
 						//エラーのあるものはNG
@@ -855,7 +855,7 @@ namespace ESRemoteUtility
 						ret = -1;
 				    }
 		            break;
-                case Command.End:       //記録停止
+                case Command.STOP_RECORDING:       //記録停止
 					if (remoteExecTable.Rows[rows]["Error_Status"].ToString().Trim() != "")
 					{
 						//エラーのあるものはNG
@@ -868,7 +868,7 @@ namespace ESRemoteUtility
 						ret = -1;
 				    }
 		            break;
-				case Command.Format:	// No.2 EQUOX-99 SDFormat追加にたいする対応・・・EQUO_No2_FUNCTION追加（EQUOX-43）・
+				case Command.WRITE_TO_SD_CARD:	// No.2 EQUOX-99 SDFormat追加にたいする対応・・・EQUO_No2_FUNCTION追加（EQUOX-43）・
 					if (remoteExecTable.Rows[rows]["Error_Status"].ToString().Trim() != "")
 					{
 						//エラーのあるものはNG
@@ -884,7 +884,7 @@ namespace ESRemoteUtility
 						ret = -1;
 				    }
 		            break;
-				case Command.Refresh:	//アラームクリア
+				case Command.CLEAR_ALARM:	//アラームクリア
 					if (remoteExecTable.Rows[rows]["Alarm_Status"].ToString().Trim() == "")
 					{
 						//アラームの無いものはNG
@@ -898,7 +898,7 @@ namespace ESRemoteUtility
 						ret = -1;
 				    }
 		            break;
-                case Command.SetTime:   //時刻設定
+                case Command.TIME_ADJUSTMENT:   //時刻設定
 					// The settings-key start state is allowed here because that is the status a
 					// device reports just after a restart.
 					if( ( (string)remoteExecTable.Rows[rows]["Status"] != Resources.IDS_EQUO_STATUS_MONITOR ) &&		// No.3 EQUOX-91 再起動直後はステータス「設定鍵起動」なので、時刻設定コマンド抑止しない様に変更・・・EQUO_No3_不具合対応（EQUOX-90） 
@@ -909,18 +909,18 @@ namespace ESRemoteUtility
 		        	    ret = -1;
 					}
 					break;
-				case Command.KTRst:     //再起動
+				case Command.RESTART:     //再起動
 		            break;
-		        case Command.ErrRefresh:		// No.2 EQUOX-61 COMMANDにエラークリアを追加・・・EQUO_No2_FUNCTION追加（EQUOX-44）・
+		        case Command.CLEAR_ERROR:		// No.2 EQUOX-61 COMMANDにエラークリアを追加・・・EQUO_No2_FUNCTION追加（EQUOX-44）・
 					if (remoteExecTable.Rows[rows]["Error_Status"].ToString().Trim() == "")
 					{
 						//エラーの無いものはNG
 						ret = -1;
 					}
 		            break;
-		        case Command.Update:
+		        case Command.UPDATE:
 					break;
-				case Command.KMMode:
+				case Command.CHANGE_KMX_MODE:
 					string error_status = remoteExecTable.Rows[rows]["Error_Status"].ToString().Trim();
 					string status = remoteExecTable.Rows[rows]["Status"].ToString().Trim();
 					// Device_ID is read from sourceTable at the same row index, so the two tables
@@ -928,7 +928,7 @@ namespace ESRemoteUtility
 					EpcModelId modelId = (EpcModelId)int.Parse(sourceTable.Rows[rows]["Device_ID"].ToString());
 
 					// Mode change is allowed only for the EQUOXK model.
-					if( modelId != EpcModelId.EQUOXK )	// No.3-1 EQUOX-143 EQUOXK以外の動作保証外機種の判定 20110713	
+					if( modelId != EpcModelId.KMX21 )	// No.3-1 EQUOX-143 EQUOXK以外の動作保証外機種の判定 20110713	
 					{
 						ret = -1;
 					}

@@ -157,7 +157,7 @@ namespace ESRemoteUtility{
 
 					IEpc epc = EPCFactory.Instance.GetEPC(deviceId);
 					Dictionary<string, object> ret = epc.CheckParam(column_name, data, this.dataGridView1.Rows[i]);
-					if((EPCFactory.ResultCode)ret["RESULT"] == EPCFactory.ResultCode.CHECKED_OK_DATA)
+					if((EPCFactory.ResultCode)ret["RESULT"] == EPCFactory.ResultCode.CHECK_OK)
 					{
 						// The checker may return a normalised value that differs from the input,
 						// and that value replaces what the user typed.
@@ -238,7 +238,7 @@ namespace ESRemoteUtility{
 
 			IEpc epc = EPCFactory.Instance.GetEPC(deviceId);
 			Dictionary<string, object> check = epc.CheckParam(column_name, data, this.dataGridView1.Rows[row]);
-			if((EPCFactory.ResultCode)check["RESULT"] == EPCFactory.ResultCode.CHECKED_OK_DATA)
+			if((EPCFactory.ResultCode)check["RESULT"] == EPCFactory.ResultCode.CHECK_OK)
 			{
 				ret = true;
 			}
@@ -494,35 +494,35 @@ namespace ESRemoteUtility{
 			string str;
 			switch (mode)
 			{
-				case EpcModeStatus.DMM_STAT_MONITOR:
+				case EpcModeStatus.MONITOR:
 					str = Properties.Resources.IDS_EQUO_STATUS_MONITOR;
 					break;
-				case EpcModeStatus.DMM_STAT_REC:
+				case EpcModeStatus.REC:
 					str = Properties.Resources.IDS_EQUO_STATUS_REC;
 					break;
-				case EpcModeStatus.DMM_STAT_SETTING_KEY:
+				case EpcModeStatus.SETTING_KEY:
 					str = Properties.Resources.IDS_EQUO_STATUS_SETTING_KEY;
 					break;
-				case EpcModeStatus.DMM_STAT_SETTING_COM:
+				case EpcModeStatus.SETTING_COM:
 					str = Properties.Resources.IDS_EQUO_STATUS_SETTING_COM;
 					break;
-				case EpcModeStatus.DMM_STAT_FTP:
+				case EpcModeStatus.FTP:
 					str = Properties.Resources.IDS_EQUO_STATUS_FTP;
 					break;
-				case EpcModeStatus.DMM_STAT_RESUME:
+				case EpcModeStatus.HARD_CHECK:
 					// The resume state deliberately shows as an empty status cell.
 					str = "";
 					break;
-				case EpcModeStatus.DMM_STAT_KM_SETTINGS:
+				case EpcModeStatus.KM_SETTINGS:
 					str = Properties.Resources.IDS_EQUO_STATUS_KM_SETTINGS;
 					break;
-				case EpcModeStatus.DMM_STAT_ERROR:
+				case EpcModeStatus.ERROR:
 					str = Properties.Resources.IDS_EQUO_STATUS_ERROR;
 					break;
-				case EpcModeStatus.DMM_STAT_ACCESS_SD:
+				case EpcModeStatus.ERROR_SD:
 					str = Properties.Resources.IDS_EQUO_STATUS_ACCESS_SD;
 					break;
-				case EpcModeStatus.DMM_STAT_TEST:
+				case EpcModeStatus.TEST:
 					str = Properties.Resources.IDS_EQUO_STATUS_TEST;
 					break;
 				default:
@@ -541,10 +541,10 @@ namespace ESRemoteUtility{
 			string str;
 			switch(mode)
 			{
-				case EpcAlarmStatus.DMM_ALARM_STAT_NOME:
+				case EpcAlarmStatus.OFF:
 					str = Properties.Resources.IDS_EQUO_ALARM_NONE;
 					break;
-				case EpcAlarmStatus.DMM_ALARM_STAT_OCCUR:
+				case EpcAlarmStatus.ON:
 					str = Properties.Resources.IDS_EQUO_ALARM_OCCUR;
 					break;
 				// Unknown alarm values are shown the same as no alarm.

@@ -4,11 +4,6 @@ namespace ESRemoteUtility
 {
     partial class MainForm
     {
-        /// <summary>
-        /// 必要なデザイナー変数です。
-        /// </summary>
-        private System.ComponentModel.IContainer components = null;
-
         private MenuStrip menuStrip1;
         private ToolStripMenuItem tsmiFile;
         private ToolStripMenuItem tsmiExit;

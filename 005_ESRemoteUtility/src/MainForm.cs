@@ -3,7 +3,6 @@ using System.Net.Sockets;
 using System.Runtime.InteropServices;
 using System.Windows.Forms;
 
-using ESRemoteUtility.Event;
 using ESRemoteUtility.Control;
 
 namespace ESRemoteUtility

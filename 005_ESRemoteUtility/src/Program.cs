@@ -26,6 +26,8 @@ namespace ESRemoteUtility {
 			} else if((!System.Threading.Thread.CurrentThread.CurrentCulture.Name.StartsWith("ja")) && (!System.Threading.Thread.CurrentThread.CurrentCulture.Name.StartsWith("zh"))) {
 				System.Threading.Thread.CurrentThread.CurrentUICulture = new System.Globalization.CultureInfo("en");
 			}
+			// Worker threads (device calls, whose error texts are compared with this form's) take the same language.
+			System.Globalization.CultureInfo.DefaultThreadCurrentUICulture = System.Threading.Thread.CurrentThread.CurrentUICulture;
 			
 			//アプリケーションの二重起動チェック
 			try {
