@@ -338,6 +338,13 @@ Public Class frmMain
         ' The tree is rebuilt after the settings dialog closes, since the device lists may have
         ' changed.
         subUpdateTreeView()
+
+        ' A program that asked for this dialog (message &H812C) is told that it closed (WParam 20), so
+        ' that it reads the devices again.
+        If p_hWnd <> IntPtr.Zero Then
+            clsProcessMsg.PostMessage(p_hWnd, &H8136, 20, 0)
+            p_hWnd = IntPtr.Zero
+        End If
     End Sub
 
     '================================================================================

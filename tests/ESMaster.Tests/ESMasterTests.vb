@@ -72,6 +72,10 @@ Public Class ESMasterTests
                 Dim v As Integer = (CInt(rows(i)) << 24) Or (CInt(rows(i + 1)) << 16) Or (CInt(rows(i + 2)) << 8) Or rows(i + 3)
                 Assert.InRange(v, 0, 5000)  ' TEST values
             Next
+            ' Channel 5 is the CTX21 stand-in's current (10.0 A +-20 %, one decimal), with no alarm or error flag.
+            Dim c As Integer = r * 30 + 16
+            Assert.InRange((CInt(rows(c)) << 24) Or (CInt(rows(c + 1)) << 16) Or (CInt(rows(c + 2)) << 8) Or rows(c + 3), 80, 120)
+            Assert.Equal(0, CInt(rows(r * 30 + 29)))
         Next
 
         ' Clearing leaves nothing to read.

@@ -261,17 +261,15 @@ namespace ESRemoteUtility.Tests
         }
     }
 
-    /// <summary>Issue 7: the KMX mode change, in a window of its own (its second row ends up pointed at another device).</summary>
+    /// <summary>Issue 7: the KMX mode change, in a window of its own with a DPX21 and a KMX21.</summary>
     public class KmxModeTests
     {
         [Fact]
         public void The_KMX_mode_change_takes_the_mode_chosen_in_its_dialog()
         {
-            using (ToolSession tool = new ToolSession("127.0.0.65", 0x61, "20240065", "127.0.0.66", 0x60, "20240066"))
-            using (DeviceOnLoopback kmx = new DeviceOnLoopback("127.0.0.67", 0x62, "20240067"))
+            using (ToolSession tool = new ToolSession("127.0.0.65", 0x61, "20240065", "127.0.0.67", 0x62, "20240067"))
             {
-                // ES Master does not connect a KMX21 stand-in (README): the second row is pointed at one instead.
-                tool.Remote.Rows[1]["IP_Address"] = kmx.Ip;
+                DeviceOnLoopback kmx = tool.Devices[1];
                 tool.Answer = f => DialogResult.Yes;
                 tool.Refresh();
                 List<string> targets = new List<string>();
