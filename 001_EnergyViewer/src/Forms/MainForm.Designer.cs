@@ -125,7 +125,7 @@ namespace EnergyViewer.Forms
             this.TopPanel.Dock = System.Windows.Forms.DockStyle.Top;
             this.TopPanel.Size = new System.Drawing.Size(1000, 96);
             this.DateState.Location = new System.Drawing.Point(8, 6);
-            this.DateState.Size = new System.Drawing.Size(425, 28);
+            this.DateState.Size = new System.Drawing.Size(500, 28);
             this.DateState.CurrentDateChanged += new System.EventHandler(this.DateState_CurrentDateChanged);
             //
             // RangeGroup
@@ -190,20 +190,20 @@ namespace EnergyViewer.Forms
             //
             // axis combos
             //
-            this.LeftAxisLabel.Location = new System.Drawing.Point(472, 10);
+            this.LeftAxisLabel.Location = new System.Drawing.Point(575, 10);
             this.LeftAxisLabel.Size = new System.Drawing.Size(80, 20);
             this.LeftAxisLabel.TextAlign = System.Drawing.ContentAlignment.MiddleRight;
             this.LeftAxisLabel.Text = "左軸：";
             this.LeftAxisCombo.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList;
-            this.LeftAxisCombo.Location = new System.Drawing.Point(554, 10);
+            this.LeftAxisCombo.Location = new System.Drawing.Point(657, 10);
             this.LeftAxisCombo.Size = new System.Drawing.Size(150, 20);
             this.LeftAxisCombo.SelectedIndexChanged += new System.EventHandler(this.AxisCombo_SelectedIndexChanged);
-            this.RightAxisLabel.Location = new System.Drawing.Point(708, 10);
+            this.RightAxisLabel.Location = new System.Drawing.Point(811, 10);
             this.RightAxisLabel.Size = new System.Drawing.Size(80, 20);
             this.RightAxisLabel.TextAlign = System.Drawing.ContentAlignment.MiddleRight;
             this.RightAxisLabel.Text = "右軸：";
             this.RightAxisCombo.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList;
-            this.RightAxisCombo.Location = new System.Drawing.Point(790, 10);
+            this.RightAxisCombo.Location = new System.Drawing.Point(893, 10);
             this.RightAxisCombo.Size = new System.Drawing.Size(150, 20);
             this.RightAxisCombo.SelectedIndexChanged += new System.EventHandler(this.AxisCombo_SelectedIndexChanged);
             //
