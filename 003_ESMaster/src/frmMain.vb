@@ -339,10 +339,10 @@ Public Class frmMain
         ' changed.
         subUpdateTreeView()
 
-        ' A program that asked for this dialog (message &H812C) is told that it closed (WParam 20), so
-        ' that it reads the devices again.
+        ' A program that asked for this dialog (message &H812C) is told that it closed, so that it
+        ' reads the devices again.
         If p_hWnd <> IntPtr.Zero Then
-            clsProcessMsg.PostMessage(p_hWnd, &H8136, 20, 0)
+            clsProcessMsg.PostMessage(p_hWnd, &H8136, clsProcessMsg.WM_APP_WPARA_DEL, 0)
             p_hWnd = IntPtr.Zero
         End If
     End Sub

@@ -231,9 +231,6 @@ namespace ESRemoteUtility
         }
 
         /// <summary>
-        /// ES Masterのウィンドウへメッセージを投函する。
-        /// </summary>
-        /// <summary>
         /// ES Masterからの応答（0x8136）を受ける。wParamが WM_APP_WPARA_DISP ならクライアント設定が開かれたので
         /// 画面を戻し、WM_APP_WPARA_DEL ならクライアント設定が閉じられたので機器一覧を読み直す（機器が変わり得る）。
         /// </summary>
@@ -255,6 +252,9 @@ namespace ESRemoteUtility
             base.WndProc(ref m);
         }
 
+        /// <summary>
+        /// ES Masterのウィンドウへメッセージを投函する。
+        /// </summary>
         private void SendMessageToESM(int msg, int wParam, int lParam)
         {
             sndMsg = msg;

@@ -146,21 +146,12 @@ namespace EquoDevice
                     return new EQUOResponceC_RESET(0, 0);
                 }
                 if (cmd is EQUOCommandC_OUTREC) return new EQUOResponceC_OUTREC(0, 0);
-                if (cmd is EQUOCommandC_INIT) return new EQUOResponceC_INIT(0, 0);
-                if (cmd is EQUOCommandC_UPDATE) return new EQUOResponceC_UPDATE(0, 0);
-                if (cmd is EQUOCommandT_ALARM) { m_alarm = (byte)(((EQUOCommandT_ALARM)cmd).IsOn ? 1 : 0); return new EQUOResponceT_ALARM(0, 0); }
-                if (cmd is EQUOCommandT_DISP) return new EQUOResponceT_DISP(0, 0);
-                if (cmd is EQUOCommandT_KEY) return new EQUOResponceT_KEY(0, 0, 0);
-                if (cmd is EQUOCommandT_SENSOR) return new EQUOResponceT_SENSOR(0, 0);
-                if (cmd is EQUOCommandT_SD) return new EQUOResponceT_SD(0, 0);
-                if (cmd is EQUOCommandT_POWER) return new EQUOResponceT_POWER(0, 0, 0, 300);
-                if (cmd is EQUOCommandT_SLEEP) return new EQUOResponceT_SLEEP(0, 0);
-                // N_REQ: no stored record.
-                return new EQUOResponceN_REQ(0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, new DateTime(2000, 1, 1));
+                // The commands no tool sends are refused as a grammar error.
+                return new EQUOResponceGrammerError(1, 0);
             }
         }
 
-        // ES Master's node requests; null for the others. 002's N_REQ (to F0 F0 F0) stays with Answer.
+        // ES Master's node requests; null for the others (0x5100 to F0 F0 F0 is 002's N_REQ, which no tool sends).
         string AnswerNode(byte[] d)
         {
             int code = d.Length < 14 ? 0 : d[4] << 8 | d[5];

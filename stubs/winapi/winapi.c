@@ -71,7 +71,7 @@ static void free_lines(char **lines, int n)
     free(lines);
 }
 
-/* The section name of a "[name]" line, or NULL. */
+/* -1 for a line that is no "[section]", else whether it is section name. */
 static int section_is(const char *line, const char *name)
 {
     char tmp[4096], *s, *e;
@@ -79,7 +79,7 @@ static int section_is(const char *line, const char *name)
     s = trim(tmp);
     if (*s != '[' || !(e = strchr(s, ']'))) return -1;
     *e = 0;
-    return name == NULL ? 1 : strcasecmp(trim(s + 1), name) == 0;
+    return strcasecmp(trim(s + 1), name) == 0;
 }
 
 /* Splits "key=value" into trimmed parts in tmp; returns 0 for lines without '='. */
@@ -129,17 +129,12 @@ int GetPrivateProfileString(const char *app, const char *key, const char *def,
     for (i = 0; i < n; i++) {
         int sec = section_is(lines[i], app);
         if (sec >= 0) {
-            if (app == NULL && sec == 1) {
-                char name[4096], *s = strchr(lines[i], '[') + 1;
-                strncpy(name, s, sizeof name - 1); name[sizeof name - 1] = 0;
-                *strchr(name, ']') = 0;
-                pos = append_name(out, size, pos, trim(name));
-            }
-            in = sec == 1 && app != NULL;
+            in = sec;
             continue;
         }
         if (!in || !split_key(lines[i], tmp, sizeof tmp, &k, &v)) continue;
         if (key == NULL) {
+            /* No key: the section's key names, each ending in NUL. */
             pos = append_name(out, size, pos, k);
         } else if (strcasecmp(k, key) == 0) {
             result = copy_value(v, out, size);
@@ -147,7 +142,7 @@ int GetPrivateProfileString(const char *app, const char *key, const char *def,
         }
     }
     free_lines(lines, n);
-    if (app == NULL || key == NULL) {
+    if (key == NULL) {
         if (pos == 0 && size > 1) out[0] = out[1] = 0;
         return pos;
     }
@@ -162,7 +157,6 @@ int WritePrivateProfileStringA(const char *app, const char *key, const char *val
     int n = read_lines(file, &lines), i, in = 0, found_sec = 0, done = 0;
     FILE *f;
 
-    if (app == NULL) { free_lines(lines, n); return 0; }
     path = unix_path(file);
     f = fopen(path, "w");
     free(path);
@@ -170,22 +164,18 @@ int WritePrivateProfileStringA(const char *app, const char *key, const char *val
     for (i = 0; i < n; i++) {
         int sec = section_is(lines[i], app);
         if (sec >= 0) {
-            if (in && !done && key && value) { fprintf(f, "%s=%s\n", key, value); done = 1; }
-            in = sec == 1;
+            /* The key goes at the end of its section when it is not there yet. */
+            if (in && !done) { fprintf(f, "%s=%s\n", key, value); done = 1; }
+            in = sec;
             if (in) found_sec = 1;
-            if (in && key == NULL) continue;            /* the whole section goes */
-            fprintf(f, "%s\n", lines[i]);
-            continue;
-        }
-        if (in && key == NULL) continue;
-        if (in && !done && split_key(lines[i], tmp, sizeof tmp, &k, &v) && strcasecmp(k, key) == 0) {
-            if (value) fprintf(f, "%s=%s\n", key, value);
+        } else if (in && !done && split_key(lines[i], tmp, sizeof tmp, &k, &v) && strcasecmp(k, key) == 0) {
+            fprintf(f, "%s=%s\n", key, value);
             done = 1;
             continue;
         }
         fprintf(f, "%s\n", lines[i]);
     }
-    if (key && value && !done) {
+    if (!done) {
         if (!found_sec) fprintf(f, "[%s]\n", app);
         fprintf(f, "%s=%s\n", key, value);
     }
