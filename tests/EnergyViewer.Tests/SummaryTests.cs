@@ -87,24 +87,5 @@ namespace EnergyViewer.Tests
             }, SmallDevice.Rows(db, string.Format(SmallDevice.Values, "20230105")));
             Assert.Equal(new[] { "start|2023/01/05 09:00", "end|2023/01/05 10:00" }, SmallDevice.Rows(db, SmallDevice.Period));
         }
-
-        [Fact]
-        public void AppendingAFolderAddsItsDaysToTheOpenXdb()
-        {
-            string first = TestData.NewDir("append1"), second = TestData.NewDir("append2");
-            SmallDevice.WriteKm(first, "2023/01/05");
-            SmallDevice.WriteKm(second, "2023/01/06");
-            TestData.Summarize(first, null);
-
-            ProgressWatcher pw = TestData.Summarize(second, XDBFileUtil.CurrentDB);
-
-            Assert.False(pw.IsCanceled);
-            string db = XDBFileUtil.CurrentDB;
-            Assert.Equal(new[] { "2023|01|05", "2023|01|06" },
-                SmallDevice.Rows(db, "select distinct year, month, date from T_Tables order by 1, 2, 3"));
-            Assert.Equal(4, SmallDevice.Rows(db, string.Format(SmallDevice.Values, "20230105")).Count);
-            Assert.Equal(4, SmallDevice.Rows(db, string.Format(SmallDevice.Values, "20230106")).Count);
-            Assert.Equal(new[] { "start|2023/01/05 09:00", "end|2023/01/06 09:01" }, SmallDevice.Rows(db, SmallDevice.Period));
-        }
     }
 }

@@ -17,7 +17,9 @@ namespace EnergyViewer.Forms
         {
             InitializeComponent();
 
-            this.Text = Resources.IDS_FRM_SETTING_ENCODE1_LBL;
+            this.Text = Resources.IDS_FRM_CSVSETTING_LBL;
+            Utf8RadioButton.Text = Resources.IDS_FRM_CSVSETTING_UTF8_LBL;
+            AnsiRadioButton.Text = Resources.IDS_FRM_CSVSETTING_ANSI_LBL;
             OkButton.Text = Resources.IDS_BTN_OK;
             CloseButton.Text = Resources.IDS_BTN_CANCEL;
 

@@ -731,8 +731,13 @@ namespace EnergyViewer.Forms
                     dlg.ShowDialog(this);
                 }
             }
-            if (pw.IsCanceled || !marge.ExistMargeRecord)
+            if (pw.IsCanceled)
             {
+                return;
+            }
+            if (!marge.ExistMargeRecord)
+            {
+                MessageBox.Show(this, Resources.IDS_MSG_WARNNING14, Resources.IDS_MSG_TITLE_WARNING, MessageBoxButtons.OK, MessageBoxIcon.Warning);
                 return;
             }
             openedPath = string.Empty;

@@ -25,8 +25,8 @@ namespace EnergyViewer.Forms
             InitializeComponent();
             _channelTable = channelTable;
 
-            this.Text = Resources.IDS_FRM_SUMMARY_LBL;
-            TitleLabel.Text = Resources.IDS_FRM_SUMMARY_TITLE_LBL;
+            this.Text = Resources.IDS_FRM_SELECTCHANNEL_LBL;
+            TitleLabel.Text = Resources.IDS_FRM_SELECTCHANNEL_TITLE_LBL;
             OkButton.Text = Resources.IDS_BTN_OK;
             CloseButton.Text = Resources.IDS_BTN_CANCEL;
 

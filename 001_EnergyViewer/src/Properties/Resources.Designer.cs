@@ -47,7 +47,6 @@ namespace EnergyViewer.Properties {
         internal static string IDS_FRM_CHANNELSETTING_TITLE_LBL { get { return Get("IDS_FRM_CHANNELSETTING_TITLE_LBL"); } }
         internal static string IDS_FRM_CSVSETTING_ANSI_LBL { get { return Get("IDS_FRM_CSVSETTING_ANSI_LBL"); } }
         internal static string IDS_FRM_CSVSETTING_LBL { get { return Get("IDS_FRM_CSVSETTING_LBL"); } }
-        internal static string IDS_FRM_CSVSETTING_TITLE_LBL { get { return Get("IDS_FRM_CSVSETTING_TITLE_LBL"); } }
         internal static string IDS_FRM_CSVSETTING_UTF8_LBL { get { return Get("IDS_FRM_CSVSETTING_UTF8_LBL"); } }
         internal static string IDS_FRM_CSV_GRAPH_LBL { get { return Get("IDS_FRM_CSV_GRAPH_LBL"); } }
         internal static string IDS_FRM_CSV_GRAPH_RANGE_ALL { get { return Get("IDS_FRM_CSV_GRAPH_RANGE_ALL"); } }
