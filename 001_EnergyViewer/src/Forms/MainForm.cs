@@ -390,13 +390,6 @@ namespace EnergyViewer.Forms
         /// <returns>表示したか</returns>
         private bool OpenFile(string path)
         {
-            // SQLite would create a missing file, so a missing path is refused here.
-            if (!File.Exists(path))
-            {
-                MessageBox.Show(Resources.IDS_MSG_WARNNING02 + Environment.NewLine + path,
-                                Resources.IDS_MSG_TITLE_WARNING, MessageBoxButtons.OK, MessageBoxIcon.Warning);
-                return false;
-            }
             try
             {
                 if (!CheckVersion(path))
@@ -423,10 +416,17 @@ namespace EnergyViewer.Forms
         }
 
         /// <summary>
-        /// v1.0のﾌｧｲﾙは確認後に変換し、ﾊﾞｰｼﾞｮﾝを確認する
+        /// ないﾌｧｲﾙは断り、v1.0のﾌｧｲﾙは確認後に変換し、ﾊﾞｰｼﾞｮﾝを確認する
         /// </summary>
         private bool CheckVersion(string path)
         {
+            // SQLite would create a missing file, so a missing path is refused here.
+            if (!File.Exists(path))
+            {
+                MessageBox.Show(Resources.IDS_MSG_WARNNING02 + Environment.NewLine + path,
+                                Resources.IDS_MSG_TITLE_WARNING, MessageBoxButtons.OK, MessageBoxIcon.Warning);
+                return false;
+            }
             if (XDBMigration.NeedForMigration(path))
             {
                 if (MessageBox.Show(Resources.IDS_MSG_WARNNING17, Resources.IDS_MSG_TITLE_APP, MessageBoxButtons.YesNo) == DialogResult.No)
@@ -766,12 +766,6 @@ namespace EnergyViewer.Forms
         /// <param name="path">xdbﾌｧｲﾙ</param>
         private void OpenCompare(string path)
         {
-            if (!File.Exists(path))
-            {
-                MessageBox.Show(Resources.IDS_MSG_WARNNING02 + Environment.NewLine + path,
-                                Resources.IDS_MSG_TITLE_WARNING, MessageBoxButtons.OK, MessageBoxIcon.Warning);
-                return;
-            }
             try
             {
                 if (!CheckVersion(path))
