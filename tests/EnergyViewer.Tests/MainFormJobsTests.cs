@@ -186,13 +186,24 @@ namespace EnergyViewer.Tests
         [Fact]
         public void ComparisonShowsBothFiles()
         {
+            // The compared file is saved with its axes swapped: left power, right energy.
+            string compPath = TestData.SampleCopy("comp");
+            using (var c = new MainForm(compPath))
+            {
+                UI.Field<ComboBox>(c, "LeftAxisCombo").SelectedIndex = 1;
+                UI.Field<ComboBox>(c, "RightAxisCombo").SelectedIndex = 1;
+                UI.Invoke(c, "Save", compPath);
+            }
             using (var f = new MainForm(TestData.SampleCopy("main")))
             {
                 UI.Field<RadioButton>(f, "Date60Radio").Checked = true;
-                UI.Invoke(f, "OpenCompare", TestData.SampleCopy("comp"));
+                UI.Invoke(f, "OpenCompare", compPath);
                 GraphUtil g = Graph(f);
                 Assert.Equal(2, g.GraphParam.Keys.Count);
                 GraphParam comp = g.GraphParam.Values.Single(p => p.GraphState.DbPath != XDBFileUtil.CurrentDB);
+                // It follows the view's axis data types, on opening and on a change of an axis.
+                Assert.Equal(new[] { "1", "2" }, Param(f).GraphState.AxisStateList.Select(a => a.DatatypeId));
+                Assert.Equal(new[] { "1", "2" }, comp.GraphState.AxisStateList.Select(a => a.DatatypeId));
                 // The compared file follows the shown range; each file draws its own total bar.
                 Assert.Equal(GraphState.DateRange.Date60, comp.GraphState.DateRangeState);
                 Assert.Equal(24, comp.XData.Length);
@@ -214,6 +225,9 @@ namespace EnergyViewer.Tests
                 Assert.True(n1 > 0);
                 Assert.Equal(2 * n1, lines[0].Split(',').Count(c => c.Contains("KM001")));
                 Assert.Equal(25, lines.Length);
+
+                UI.Field<ComboBox>(f, "RightAxisCombo").SelectedIndex = 1;
+                Assert.Equal(new[] { "1", "1" }, comp.GraphState.AxisStateList.Select(a => a.DatatypeId));
             }
         }
     }

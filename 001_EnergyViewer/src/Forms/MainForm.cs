@@ -365,7 +365,7 @@ namespace EnergyViewer.Forms
             string left = dtDatatype.Rows[LeftAxisCombo.SelectedIndex]["data_type_id"].ToString();
             string right = RightAxisCombo.SelectedIndex > 0
                 ? dtDatatype.Rows[RightAxisCombo.SelectedIndex - 1]["data_type_id"].ToString() : string.Empty;
-            ChangeState(s => { SetAxis(s, 0, left, dtDatatype); SetAxis(s, 1, right, dtDatatype); }, false);
+            ChangeState(s => { SetAxis(s, 0, left, dtDatatype); SetAxis(s, 1, right, dtDatatype); }, true);
         }
 
         private void ChannelGrid_CellContentClick(object sender, DataGridViewCellEventArgs e)
@@ -790,9 +790,20 @@ namespace EnergyViewer.Forms
                                 Resources.IDS_MSG_TITLE_WARNING, MessageBoxButtons.OK, MessageBoxIcon.Warning);
                 return;
             }
-            // The compared file follows the range and pattern shown.
+            // The compared file follows the range, pattern and axis data types shown.
             GraphState main = MainParam.GraphState;
-            ChangeState(s => { s.RangeState = main.RangeState; s.DateRangeState = main.DateRangeState; s.PatternState = main.PatternState; }, true);
+            DataTable dtDatatype = MainParam.GraphDB.DtDatatype;
+            ChangeState(s =>
+            {
+                s.RangeState = main.RangeState; s.DateRangeState = main.DateRangeState; s.PatternState = main.PatternState;
+                for (int i = 0; i < 2; i++)
+                {
+                    if (s.AxisStateList[i].DatatypeId != main.AxisStateList[i].DatatypeId)
+                    {
+                        SetAxis(s, i, main.AxisStateList[i].DatatypeId, dtDatatype);
+                    }
+                }
+            }, true);
         }
 
         private void CsvMenuItem_Click(object sender, EventArgs e)
