@@ -23,7 +23,7 @@ namespace ESRemoteUtility
         private DataTable remoteExecTable;
         /// <summary>パラメータ設定タブの表（dataGridView1）。列はグリッドの列順。</summary>
         private DataTable dispTable;
-        /// <summary>機器から読んだ値（dispTableと同じ列 + Device_ID）。</summary>
+        /// <summary>機器から読んだ値（dispTableと同じ列 + Device_ID。読んでいない行のDevice_IDは0：どの機種でもない）。</summary>
         private DataTable sourceTable;
         /// <summary>編集開始前のdispTableの写し。</summary>
         private DataTable tempDispTable;
@@ -43,7 +43,7 @@ namespace ESRemoteUtility
             remoteExecTable = NewTable(EXECUTE_TABLE_NAME, dataGridView2);
             dispTable = NewTable(PARAMETER_TABLE_NAME, dataGridView1);
             sourceTable = dispTable.Clone();
-            sourceTable.Columns.Add(SourceItem.DEVICE_ID, typeof(string));
+            sourceTable.Columns.Add(SourceItem.DEVICE_ID, typeof(string)).DefaultValue = "0";
             tempDispTable = dispTable.Copy();
 
             dataGridView2.AutoGenerateColumns = false;

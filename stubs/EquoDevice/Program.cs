@@ -22,8 +22,8 @@ namespace EquoDevice
 {
     public class Device
     {
-        // Status values of S_RS: 0 MONITOR, 1 REC, 3 SETTING_COM, 4 FTP.
-        const byte MONITOR = 0, REC = 1, SETTING_COM = 3, FTP = 4, ERROR = 7;
+        // Status values of S_RS: 0 MONITOR, 1 REC, 3 SETTING_COM, 4 FTP, 6 KM_SETTINGS (a KMX21's setting mode).
+        const byte MONITOR = 0, REC = 1, SETTING_COM = 3, FTP = 4, KM_SETTINGS = 6, ERROR = 7;
 
         readonly object m_lock = new object();
         readonly byte m_model;
@@ -56,8 +56,8 @@ namespace EquoDevice
                     p = new[] { 2, 0, 3, 0, 4, 0, 5, 3, 6, 0, 7, 300, 8, 0, 9, 800, 10, 200 }; break;
                 case 0x61: // DPX21: alarm1 30.0/-10.0
                     p = new[] { 2, 0, 3, 0, 4, 0, 5, 0, 6, 0, 7, 300, 8, -100 }; break;
-                case 0x62: // KMX21: 2 sensors, alarm 1000, CO2 0.555, unit offset 1
-                    p = new[] { 1, 0, 2, 2, 3, 0, 4, 0, 5, 1000, 6, 555, 7, 0, 8, 1, 9, 0 }; break;
+                case 0x62: // KMX21: 2 sensors, cycle 1 (at most 2 sensors), alarm 1000, CO2 0.555, unit offset 1
+                    p = new[] { 1, 0, 2, 2, 3, 1, 4, 0, 5, 1000, 6, 555, 7, 0, 8, 1, 9, 0 }; break;
                 default:   // CTX21: circuit/channels/range 1-based, 200.0 V, PF 1.00, 100 A, 09:00-17:00
                     p = new[] { 2, 0, 3, 0, 4, 0, 5, 1, 6, 0, 7, 1, 8, 2000, 9, 100, 0x0A, 0, 0x0B, 100, 0x0C, 10,
                                 0x0D, 1, 0x0E, 555, 0x0F, 0, 0x14, 100000, 0x15, 0, 0x16, 9 << 8, 0x17, 0,
@@ -119,12 +119,13 @@ namespace EquoDevice
                 if (cmd is EQUOCommandS_MODE)
                 {
                     byte mode = ((EQUOCommandS_MODE)cmd).Mode;
-                    SetStatus(mode == 1 ? SETTING_COM : mode == 2 ? FTP : MONITOR);
+                    SetStatus(mode == 1 ? (m_model == 0x62 ? KM_SETTINGS : SETTING_COM) : mode == 2 ? FTP : MONITOR);
                     return new EQUOResponceS_MODE(0, 0);
                 }
                 if (cmd is EQUOCommandC_STARTREC)
                 {
                     SetStatus(REC);
+                    m_dataCount = 0;   // a new recording erases the recorded data
                     return new EQUOResponceC_STARTREC(0, 0);
                 }
                 if (cmd is EQUOCommandC_STOPREC)

@@ -71,7 +71,7 @@ namespace ESRemoteEpcIF.Tests
         [Fact]
         public void ExecuteSelectSkipsRecordingWhileTheDeviceIsInSettingMode()
         {
-            using (var device = new DeviceOnLoopback(0x62))
+            using (var device = new DeviceOnLoopback(0x61))
             {
                 EPCControl epc = device.Control();
                 epc.ExecuteSelect(Command.CHANGE_KMX_MODE, (int)EpcModeType.SETTING_CHANGE);

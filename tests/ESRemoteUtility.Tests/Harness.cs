@@ -59,7 +59,7 @@ namespace ESRemoteUtility.Tests
         readonly System.Windows.Forms.Timer m_timer;
         readonly HashSet<Form> m_seen = new HashSet<Form>();
 
-        public ToolSession(params object[] devices)   // ip, model, serial, ...
+        public ToolSession(params object[] devices)   // ip, model, serial, ...; an ip of null: a TEST device (3 channels)
         {
             // As Program.Main does when no LANG_* marker is present and the system language is neither ja nor zh.
             Thread.CurrentThread.CurrentUICulture = CultureInfo.DefaultThreadCurrentUICulture = new CultureInfo("en");
@@ -69,8 +69,10 @@ namespace ESRemoteUtility.Tests
             {
                 for (int i = 0; i < devices.Length; i += 3)
                 {
-                    Devices.Add(new DeviceOnLoopback((string)devices[i], (byte)(int)devices[i + 1], (string)devices[i + 2]));
-                    ini.Write("[{0:000}]\nFormat=0\nProtocol=0\nIPAddress={1}\nIPPort=2323\nUSBPort=1\nCHNum=1\nCOM=1\n", i / 3, devices[i]);
+                    bool test = devices[i] == null;
+                    if (!test) Devices.Add(new DeviceOnLoopback((string)devices[i], (byte)(int)devices[i + 1], (string)devices[i + 2]));
+                    ini.Write("[{0:000}]\nFormat={2}\nProtocol={2}\nIPAddress={1}\nIPPort=2323\nUSBPort=1\nCHNum={3}\nCOM=1\n",
+                              i / 3, devices[i] ?? "127.0.0.1", test ? 255 : 0, test ? 3 : 1);
                 }
             }
             TcpListener free = new TcpListener(IPAddress.Loopback, 0);

@@ -261,19 +261,19 @@ namespace ESRemoteUtility.Tests
         }
     }
 
-    /// <summary>Issue 7: the KMX mode change, in a window of its own with a DPX21 and a KMX21.</summary>
+    /// <summary>Issues 7 and 15: the KMX mode change, in a window of its own with a DPX21, a KMX21 and a TEST device.</summary>
     public class KmxModeTests
     {
         [Fact]
         public void The_KMX_mode_change_takes_the_mode_chosen_in_its_dialog()
         {
-            using (ToolSession tool = new ToolSession("127.0.0.65", 0x61, "20240065", "127.0.0.67", 0x62, "20240067"))
+            using (ToolSession tool = new ToolSession("127.0.0.65", 0x61, "20240065", "127.0.0.67", 0x62, "20240067", null, 0xFF, null))
             {
                 DeviceOnLoopback kmx = tool.Devices[1];
                 tool.Answer = f => DialogResult.Yes;
                 tool.Refresh();
                 List<string> targets = new List<string>();
-                int mode = (int)EpcModeType.FTP;
+                int mode = (int)EpcModeType.SETTING_CHANGE;
                 tool.Answer = f =>
                 {
                     if (!(f is KmxChangeModeDlg)) return DialogResult.Yes;
@@ -282,13 +282,14 @@ namespace ESRemoteUtility.Tests
                     f.Controls.OfType<ComboBox>().Single().SelectedIndex = mode;
                     return DialogResult.OK;
                 };
-                tool.Tick(0, 1);
+                Assert.Equal("--", tool.Remote.Rows[2]["IP_Address"]);   // the TEST row, not read
+                tool.Tick(0, 1, 2);
                 tool.Send(8);
-                Assert.Equal(new[] { kmx.Ip }, targets);      // the DPX21 row is no KMX21
-                Assert.Equal(ToolSession.Text("IDS_EQUO_STATUS_FTP"), tool.Remote.Rows[1]["Status"]);
+                Assert.Equal(new[] { kmx.Ip }, targets);      // the DPX21 row and the TEST row are no KMX21
+                Assert.Equal(ToolSession.Text("IDS_EQUO_STATUS_KM_SETTINGS"), tool.Remote.Rows[1]["Status"]);
                 EPCControl device = new EPCControl(kmx.Ip, 2323);
                 device.UpDated();
-                Assert.Equal(EpcModeStatus.FTP, device.GetStatusAct());
+                Assert.Equal(EpcModeStatus.KM_SETTINGS, device.GetStatusAct());
 
                 mode = (int)EpcModeType.NORMAL;
                 tool.Send(8);
