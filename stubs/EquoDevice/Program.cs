@@ -68,11 +68,11 @@ namespace EquoDevice
             return d;
         }
 
-        // Data count grows by one per second while recording.
+        // Data count grows by one record a minute while recording.
         ushort DataCount()
         {
             int n = m_dataCount;
-            if (m_status == REC) n += (int)(DateTime.Now - m_recStart).TotalSeconds;
+            if (m_status == REC) n += (int)(DateTime.Now - m_recStart).TotalMinutes;
             return (ushort)Math.Min(n, ushort.MaxValue);
         }
 
