@@ -61,7 +61,7 @@ Module mduCommon
     ''' Writes go through the ANSI entry point, while reads use CharSet.Auto. Values must survive
     ''' the ANSI code page to read back unchanged.
     ''' </summary>
-    Public Declare Function WritePrivateProfileString Lib "Kernel32.dll" Alias "WritePrivateProfileStringA" (ByVal lpAppName As String, ByVal lpKeyName As String, ByVal lpString As String, ByVal lpFileName As String) As Integer
+    Public Declare Function WritePrivateProfileString Lib "Kernel32.dll" Alias "WritePrivateProfileStringA" (<MarshalAs(UnmanagedType.LPStr)> ByVal lpAppName As String, <MarshalAs(UnmanagedType.LPStr)> ByVal lpKeyName As String, <MarshalAs(UnmanagedType.LPStr)> ByVal lpString As String, <MarshalAs(UnmanagedType.LPStr)> ByVal lpFileName As String) As Integer
 
     <DllImport("Kernel32.dll", EntryPoint:="GetPrivateProfileString", CharSet:=CharSet.Auto, SetLastError:=True)> _
     Public Function GetPrivateProfileString(<MarshalAs(UnmanagedType.LPTStr)> ByVal lpAppName As String, _

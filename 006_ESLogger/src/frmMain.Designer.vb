@@ -22,7 +22,6 @@ Partial Class frmMain
         Me.txtSettings.Dock = System.Windows.Forms.DockStyle.Fill
         Me.txtSettings.Name = "txtSettings"
         Me.txtSettings.ReadOnly = True
-        Me.txtSettings.ScrollBars = System.Windows.Forms.ScrollBars.Vertical
         Me.txtSettings.TabIndex = 0
         '
         'frmMain

@@ -31,7 +31,7 @@ Public Class frmMain
     End Sub
 
     Private Sub frmMain_FormClosed(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
-        Call mduCommon.fncAppExit()
+        If m_blnInit Then Call mduCommon.fncAppExit()
     End Sub
 
 End Class

@@ -139,14 +139,14 @@ Module mduCommon
     End Enum
 
     ''' <summary>
-    ''' Writing goes through the ANSI entry point while reading uses CharSet.Auto. Characters
-    ''' outside the system code page do not survive a save and reload.
+    ''' Writing goes through the ANSI entry point while reading uses CharSet.Auto. The strings are
+    ''' passed in only (LPStr), with no copy back, so multi-byte values are written whole.
     ''' </summary>
     Public Declare Function WritePrivateProfileString Lib "Kernel32.dll" Alias "WritePrivateProfileStringA" ( _
-        ByVal lpAppName As String, _
-        ByVal lpKeyName As String, _
-        ByVal lpString As String, _
-        ByVal lpFileName As String) As Integer
+        <MarshalAs(UnmanagedType.LPStr)> ByVal lpAppName As String, _
+        <MarshalAs(UnmanagedType.LPStr)> ByVal lpKeyName As String, _
+        <MarshalAs(UnmanagedType.LPStr)> ByVal lpString As String, _
+        <MarshalAs(UnmanagedType.LPStr)> ByVal lpFileName As String) As Integer
 
     <DllImport("Kernel32.dll", EntryPoint:="GetPrivateProfileString", CharSet:=CharSet.Auto, SetLastError:=True)> _
     Public Function GetPrivateProfileString( _

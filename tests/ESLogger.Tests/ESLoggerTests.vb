@@ -64,6 +64,15 @@ Public Class ESLoggerTests
         Assert.Contains("USER_STRING=MyLog", saved)
         Assert.Contains("FILE_OUTPUT=4", saved)
         Assert.Contains("REC_NO=7", saved)
+
+        ' A start that could not read the settings leaves Setting.ini as it was.
+        Using frm As New frmMain()
+            frm.Show()
+            GetType(frmMain).GetField("m_blnInit", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(frm, False)
+            WriteSettingIni("[FILE_NAME]", "USER_STRING=Kept")
+            frm.Close()
+        End Using
+        Assert.Equal("[FILE_NAME]" & vbCrLf & "USER_STRING=Kept" & vbCrLf, File.ReadAllText(Path.Combine(m_AppDir, "Setting.ini")))
     End Sub
 
     <Fact>
@@ -87,6 +96,17 @@ Public Class ESLoggerTests
         Assert.Equal(mduCommon.EN_PROGRAM_MODE.ALARM, p_ProgramAction)
         Assert.Equal({False, False, True, True, False, False, True}, {p_OutAlarm_Checked, p_RecFolde_Checked, p_No_Checked, p_UserString2_Checked, p_StartTime_Checked, p_EndTime_Checked, p_ProgramChecked})
         Assert.Equal({"Line 1", "B", "E", "N", "H"}, {p_UserString, p_UserString2, p_ErrValStr, p_NonValStr, p_HErrValStr})
+    End Sub
+
+    <Fact>
+    Public Sub JapaneseValuesAreSavedWholeAndReadBack()
+        Assert.True(mduCommon.fncAppInit())
+        p_UserString = "測定" : p_ErrValStr = "エラー値" : p_RecNo = 42
+        Assert.True(mduCommon.fncAppExit())
+
+        Assert.True(mduCommon.fncAppInit())
+        Assert.Equal({"測定", "エラー値"}, {p_UserString, p_ErrValStr})
+        Assert.Equal(42, p_RecNo)
     End Sub
 
     <Fact>
