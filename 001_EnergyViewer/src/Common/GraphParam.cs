@@ -292,6 +292,7 @@ namespace EnergyViewer.Common
 
             this.YTotal = p.YTotal;                                             // y軸の合計値
             this.ErrCounter = p.ErrCounter;                                     // 読み込みエラー件数
+            this.DataCounter = p.DataCounter;                                   // 読み込み件数
 
             this.StatsData = new Dictionary<string, GraphStats>();              // チャンネルID別の統計情報
             foreach (String key in p.StatsData.Keys)
@@ -521,13 +522,14 @@ namespace EnergyViewer.Common
             // stays 0.
             minvalue = 0.0;
             maxvalue = 0.0;
+            sumvalue = 0.0;
 
             for (int i = 0; i < dataList.Count; i++)
             {
                 if (dataList[i] != Constants.HOLE_VALUE)
                 {
-                    // sumvalue is never reset here, so calling Calc twice adds the data a second
-                    // time.
+                    // sumvalue is reset before the loop, so calling Calc again gives the same
+                    // total.
                     sumvalue += dataList[i];
                     // 最大・最小
                     if (count == 0)
