@@ -462,6 +462,10 @@ insert {0} into S_{1}  (
                 }
                 catch (Exception)
                 {
+                    if (isReplace)
+                    {
+                        throw;
+                    }
                     Update(cmd, year, month, date, hour, minute, epc_place_id, place_id, channel_type, summary_type, time_type,
                                         sum, ave, max, min, count, value, detail_value
                                         );
@@ -513,11 +517,10 @@ where year=@year
                             if (summary_type == Constants.SUMMARY_TYPE_SUM)
                             {
                                 // The addition uses the runtime type of the new value. The stored
-                                // value is cast to the same type, so a stored value of another
-                                // type makes the cast throw.
+                                // value is converted to the same type.
                                 if (value.GetType() == typeof(float))
                                 {
-                                    value = (float)value + (float)dr["value"];
+                                    value = (float)value + Convert.ToSingle(dr["value"]);
                                 }
                                 else if (value.GetType() == typeof(double))
                                 {
@@ -812,6 +815,10 @@ insert into T_Channel (
                                     // A channel type missing from the channel-type table gives
                                     // null here.
                                     DataRow dtInfo = getDataTypeInfo(dr["channel_type"].ToString());
+                                    if (dtInfo == null)
+                                    {
+                                        continue;
+                                    }
 
                                     _cmd.Parameters.AddWithValue("@epc_place_id", dr["epc_place_id"].ToString());
                                     _cmd.Parameters.AddWithValue("@place_id", dr["place_id"].ToString());
