@@ -401,6 +401,7 @@ group by
 
         public bool GetCsvData(string year, string month, string date, string hour, GraphState.Range range, GraphState.DateRange dateRange)
         {
+            _year = _month = _date = _hour = _minute = String.Empty;
             if (range == GraphState.Range.Hour)
             {
                 dtHourly = GetHourlyData(year, month, date, hour);
