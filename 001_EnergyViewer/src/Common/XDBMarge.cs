@@ -165,8 +165,10 @@ from (
 
         void StartMargeImp()
         {
-            // The date and year table name lists are not cleared here, so reusing the instance
-            // carries old names into the next merge.
+            // The date and year table name lists are cleared here, so reusing the instance
+            // starts the next merge with no old names.
+            _dateTableNames.Clear();
+            _yearTableNames.Clear();
             _errFile = new List<string>();
             _margedFileCount = 0;
             XDBFileUtil.CreateDB(XDBFileUtil.WorkDB);
