@@ -103,6 +103,10 @@ namespace EnergyViewer.Forms.Controls
         /// <param name="e"></param>
         private void StatsGrid_SelectionChanged(object sender, EventArgs e)
         {
+            if (this.StatsGrid.CurrentCell == null)
+            {
+                return;
+            }
             this.StatsGrid.Rows[this.StatsGrid.CurrentCell.RowIndex].Selected = false;
         }
 
