@@ -183,17 +183,18 @@ namespace EnergyViewer.Forms
                             }
                             //DBに格納する値に合わせて総和等の日本語を変換
                             convIndex = grdRow.Cells[(int)DataTypeColumns.Summary].Value.ToString();
-                            // The cell is overwritten in place with the stored code. Any text
-                            // other than the sum, average or maximum name is saved as "min".
-                            if (convIndex.Equals(LIST_NAME_SUM))
+                            // The cell is overwritten in place with the stored code, so a save
+                            // that is tried again reads that code. Any text other than the sum,
+                            // average or maximum name or code is saved as "min".
+                            if (convIndex.Equals(LIST_NAME_SUM) || convIndex.Equals(ZEKISAN))
                             {
                                 grdRow.Cells[(int)DataTypeColumns.Summary].Value = ZEKISAN;
                             }
-                            else if (convIndex.Equals(LIST_NAME_AVE))
+                            else if (convIndex.Equals(LIST_NAME_AVE) || convIndex.Equals(HEIKIN))
                             {
                                 grdRow.Cells[(int)DataTypeColumns.Summary].Value = HEIKIN;
                             }
-                            else if (convIndex.Equals(LIST_NAME_MAX))
+                            else if (convIndex.Equals(LIST_NAME_MAX) || convIndex.Equals(SAIDAI))
                             {
                                 grdRow.Cells[(int)DataTypeColumns.Summary].Value = SAIDAI;
                             }
@@ -426,6 +427,10 @@ namespace EnergyViewer.Forms
             string dataTypeId = string.Empty;
             foreach (DataGridViewCell grdSelectedCell in this.DatatypeGrid.SelectedCells)
             {
+                if (grdSelectedCell.RowIndex < 0)
+                {
+                    continue;
+                }
                 DataGridViewRow grdRow = this.DatatypeGrid.Rows[grdSelectedCell.RowIndex];
                 if (grdRow.Index == this.DatatypeGrid.Rows.Count - 1)
                 {
