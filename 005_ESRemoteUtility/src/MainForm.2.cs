@@ -142,13 +142,9 @@ namespace ESRemoteUtility
                   }
                 }
 
-                // sourceTable takes the edited value here, before the send. After this loop it
-                // holds the edited value even for a row whose send then fails.
+                // The edited value is collected here. sourceTable takes it only after the send
+                // for this row has completed without an error.
                 data[column.DataPropertyName] = setData;
-
-                // 取得後のパラメータ格納用テーブルにノード情報を更新
-                sourceTable.Rows[i][column.DataPropertyName]
-                    = dispTable.Rows[i][column.DataPropertyName];
               }
             }
 
@@ -218,6 +214,12 @@ namespace ESRemoteUtility
             {
               // 例外発生時、呼出元に返すための例外クラスをスロー、
               throw exception;
+            }
+
+            // 取得後のパラメータ格納用テーブルにノード情報を更新
+            foreach (string key in data.Keys)
+            {
+              sourceTable.Rows[i][key] = dispTable.Rows[i][key];
             }
 
             // Cancellation is checked only after a row's send has completed, so rows already
@@ -912,6 +914,9 @@ namespace ESRemoteUtility
                       } //// using
 
                       // ファイル使用後、全て一致するかチェック
+                      // The grid-bound table and grid styles are updated on the UI thread.
+                      this.Invoke((MethodInvoker)delegate
+                      {
                       foreach (DataRow row_ in settingData.Rows)
                       {
                         // Each file row is applied to the first editable grid row that matches it.
@@ -1087,6 +1092,7 @@ namespace ESRemoteUtility
                           errData.Add(row_[1].ToString());
                         }
                       } // foreach
+                      });
                     }
                     catch (Exception ex)
                     {
