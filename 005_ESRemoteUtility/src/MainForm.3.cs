@@ -781,7 +781,10 @@ namespace ESRemoteUtility
                     }
                 }
             }
-            else
+            if (   status != Properties.Resources.IDS_EQUO_STATUS_SETTING_KEY
+                && status != Properties.Resources.IDS_EQUO_STATUS_ERROR
+                && status != Properties.Resources.IDS_EQUO_STATUS_MONITOR
+               )
             {
             // 全て背景色を設定する
             for (int intj = from_column; intj < to_column; intj++)
