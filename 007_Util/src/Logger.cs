@@ -361,6 +361,11 @@ namespace Util
 				{
 					if (this.Equals(ForAccess))
 					{
+						DateTime now = DateTime.Now;
+						if (!prevFileName.Equals(GetLogName(now)))
+						{
+							NewLog(now);
+						}
 						xmlWriter.WriteStartElement(tagname);
 						if (attribute != null)
 						{
