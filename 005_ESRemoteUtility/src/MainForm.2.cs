@@ -491,6 +491,10 @@ namespace ESRemoteUtility
     /// <param name="e"></param>
     private void dataGridView2_SelectionChanged(object sender, EventArgs e)
     {
+      if (dataGridView2.CurrentCell == null)
+      {
+        return;
+      }
       // カレント行の選択状態を解除する。
       dataGridView2.Rows[dataGridView2.CurrentCell.RowIndex].Selected = false;
     }
