@@ -772,6 +772,8 @@ namespace EnergyViewer.Common
                 {
                     sw.Dispose();
                 }
+                // GetCsvData read each hour into the view's tables, so the view's date is read again.
+                _mainGraphParam.GraphDB.GetGraphData(_mainGraphParam.GraphState.DateState);
             }
         }
 
