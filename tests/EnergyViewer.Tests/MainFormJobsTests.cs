@@ -124,6 +124,10 @@ namespace EnergyViewer.Tests
                 string[] all = File.ReadAllLines(csv.FileName);
                 Assert.Equal(1 + 2 * 24 * 60, all.Length);
                 Assert.All(all.Skip(1), l => Assert.StartsWith("DATA,", l));
+
+                // The view reads its own hour again, not the last hour that the export read (power 4.3 kW).
+                UI.Field<RadioButton>(f, "HourRadio").Checked = true;
+                Assert.Equal(2.0, Param(f).YData[TestData.Device + "_-_" + TestData.Power][30], 3);
             }
         }
 
