@@ -5,7 +5,7 @@ using Xunit;
 
 namespace ESRemoteUtility.Tests
 {
-    /// <summary>Issue 8: Connection settings opens ES Master's client settings through window messages between the two programs.</summary>
+    /// <summary>Connection settings opens ES Master's client settings through window messages between the two programs.</summary>
     public class ConnectionSettingsTests
     {
         [Fact]

@@ -17,7 +17,7 @@ namespace ESRemoteUtility.Tests
         public void Dispose() { Tool.Dispose(); }
     }
 
-    /// <summary>Issue 7: the buttons and menus of the window, against the device stand-ins.</summary>
+    /// <summary>The buttons and menus of the window, against the device stand-ins.</summary>
     public class JobTests : IClassFixture<ToolFixture>
     {
         const int START = 1, STOP = 2;     // cmbCommand items
@@ -261,7 +261,7 @@ namespace ESRemoteUtility.Tests
         }
     }
 
-    /// <summary>Issues 7 and 15: the KMX mode change, in a window of its own with a DPX21, a KMX21 and a TEST device.</summary>
+    /// <summary>The KMX mode change, in a window of its own with a DPX21, a KMX21 and a TEST device.</summary>
     public class KmxModeTests
     {
         [Fact]

@@ -5,7 +5,7 @@ using Xunit;
 
 namespace ESRemoteUtility.Tests
 {
-    /// <summary>Issue 6: the window starts its own ES Master, lists the devices that ES Master connected, and stops it on closing.</summary>
+    /// <summary>The window starts its own ES Master, lists the devices that ES Master connected, and stops it on closing.</summary>
     public class StartTests
     {
         [Fact]

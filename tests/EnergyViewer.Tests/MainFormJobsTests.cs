@@ -10,7 +10,7 @@ using Xunit;
 
 namespace EnergyViewer.Tests
 {
-    /// <summary>Issue 10 at the window: CSV export, settings, comparison.</summary>
+    /// <summary>At the window: CSV export, settings, comparison.</summary>
     public class MainFormJobsTests
     {
         static readonly string EnergyKey = TestData.Device + "_-_" + TestData.Energy;

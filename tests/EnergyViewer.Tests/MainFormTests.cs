@@ -12,7 +12,7 @@ using Xunit;
 
 namespace EnergyViewer.Tests
 {
-    /// <summary>Issue 9: open an .xdb and show its graph, change the view, save and reopen.</summary>
+    /// <summary>Open an .xdb and show its graph, change the view, save and reopen.</summary>
     public class MainFormTests
     {
         static readonly string EnergyKey = TestData.Device + "_-_" + TestData.Energy;
