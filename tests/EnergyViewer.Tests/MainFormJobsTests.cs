@@ -14,6 +14,7 @@ namespace EnergyViewer.Tests
     public class MainFormJobsTests
     {
         static readonly string EnergyKey = TestData.Device + "_-_" + TestData.Energy;
+        static readonly string PowerKey = TestData.Device + "_-_" + TestData.Power;
 
         static GraphUtil Graph(MainForm f)
         {
@@ -127,7 +128,7 @@ namespace EnergyViewer.Tests
 
                 // The view reads its own hour again, not the last hour that the export read (power 4.3 kW).
                 UI.Field<RadioButton>(f, "HourRadio").Checked = true;
-                Assert.Equal(2.0, Param(f).YData[TestData.Device + "_-_" + TestData.Power][30], 3);
+                Assert.Equal(2.0, Param(f).YData[PowerKey][30], 3);
             }
         }
 
