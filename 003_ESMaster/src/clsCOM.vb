@@ -611,8 +611,8 @@ Public Class clsCOM
                 If .BytesToRead Then
                     '受信
                     lenRecv = objSerial.Read(Rcv, 0, Rcv.Length)
-                    ' Only the first lenRecv characters of the decoded buffer are appended.
-                    strbuf &= System.Text.Encoding.Default.GetString(Rcv).Substring(0, lenRecv)
+                    ' Only the first lenRecv bytes of the buffer are decoded and appended.
+                    strbuf &= System.Text.Encoding.Default.GetString(Rcv, 0, lenRecv)
 
                 End If
 
