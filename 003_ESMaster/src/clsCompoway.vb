@@ -146,7 +146,7 @@ fncCreateCmd_Err:
 
             intRtn = bytSum
         Catch ex As Exception
-            MessageBox.Show(ex.Message + "\r\n" + ex.ToString)
+            MessageBox.Show(ex.Message + vbCrLf + ex.ToString)
         End Try
 
         Return (intRtn)
@@ -223,7 +223,7 @@ fncCreateCmd_Err:
 
             fncRtn = (iBCC = iCalc)
         Catch ex As Exception
-            MessageBox.Show(ex.Message + "\r\n" + ex.ToString)
+            MessageBox.Show(ex.Message + vbCrLf + ex.ToString)
         End Try
 
         Return (fncRtn)
@@ -255,7 +255,7 @@ fncCreateCmd_Err:
 
             fncRtn = (sBuff = Mid(sRes, 2, 6))
         Catch ex As Exception
-            MessageBox.Show(ex.Message + "\r\n" + ex.ToString)
+            MessageBox.Show(ex.Message + vbCrLf + ex.ToString)
         End Try
 
         Return (fncRtn)
@@ -276,7 +276,7 @@ fncCreateCmd_Err:
             'レスポンスコードが0(正常)の時、True
             fncrtn = (iRslt = 0)
         Catch ex As Exception
-            MessageBox.Show(ex.Message + "\r\n" + ex.ToString)
+            MessageBox.Show(ex.Message + vbCrLf + ex.ToString)
         End Try
 
         Return (fncrtn)
@@ -408,7 +408,7 @@ fncCreateCmd_Err:
             fncRtn = True
 
         Catch ex As Exception
-            MessageBox.Show(ex.Message + "\r\n" + ex.ToString)
+            MessageBox.Show(ex.Message + vbCrLf + ex.ToString)
         End Try
 
         Return (fncRtn)
@@ -563,7 +563,7 @@ fncCreateCmd_Err:
             fncRtn = EN_MEAS_RSLT.OK
 
         Catch ex As Exception
-            MessageBox.Show(ex.Message + "\r\n" + ex.ToString)
+            MessageBox.Show(ex.Message + vbCrLf + ex.ToString)
         End Try
 
         Return (fncRtn)
