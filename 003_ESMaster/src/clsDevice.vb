@@ -382,6 +382,8 @@ Public Class clsDevice
 
     Private Sub DispMsgBox(Msg As String)
 
+        RemoveHandler bwErrMsg.DoWork, AddressOf bwErrMsg_DoWork
+        RemoveHandler bwErrMsg.RunWorkerCompleted, AddressOf bwErrMsg_RunWorkerCompleted
         AddHandler bwErrMsg.DoWork, AddressOf bwErrMsg_DoWork
         AddHandler bwErrMsg.RunWorkerCompleted, AddressOf bwErrMsg_RunWorkerCompleted
 
