@@ -178,7 +178,7 @@ Public Class clsESCom
             DataSize = 4
         End If
         If DataSize > 0 Then
-            sData += Right("0000" & Hex(Data), DataSize * 2)
+            sData += Right("00000000" & Hex(Data), DataSize * 2)
         End If
 
         ' RsltCmd is set only when the frame is built. On any runtime error the result stays
@@ -805,6 +805,7 @@ ErrHandle:
                 SidTmp = Data(2 + (DEF_NREQ_BLOCKSIZE * i))
 
                 ' A DID from 0x50 to 0x5F turns on reading of the three extra 16-bit values.
+                bNref = False
                 If DEF_OPTION_DID_MIN <= DidTmp And DidTmp <= DEF_OPTION_DID_MAX Then
                     bNref = True
                 End If
