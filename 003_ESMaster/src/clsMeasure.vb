@@ -191,7 +191,6 @@ Public Class clsMeasure
             ' Reading returns a copy of the buffer currently being filled and restarts its row
             ' count. The flag makes the worker switch to the other buffer on its next cycle, so
             ' the following samples go there.
-            blnSwitchFlag = True
             If m_SelectBuff = E_SELECT_BUFF.A Then
                 Buffer = m_Buffer_A.Clone
                 m_Counter_A = 0
@@ -199,6 +198,7 @@ Public Class clsMeasure
                 Buffer = m_Buffer_B.Clone
                 m_Counter_B = 0
             End If
+            blnSwitchFlag = True
         End Get
     End Property
     Public ReadOnly Property Counter() As Integer
@@ -285,14 +285,14 @@ Public Class clsMeasure
             'スレッドの終了待ち
             workCansel = True
             ' Waits up to C_CANSEL_TIMEOUT ms for DoWork to see workCansel and set m_Cansel. After
-            ' that the thread is aborted either way.
+            ' that the thread is aborted either way, unless StopTimer runs on that thread.
             Dim dblNow As Double = fnctimeGetTimeDbl()
             Do While Not m_Cansel
                 Thread.Sleep(10)
                 If fncSbtTime(dblNow, fnctimeGetTimeDbl()) >= C_CANSEL_TIMEOUT Then Exit Do
             Loop
             'サンプリングのリセットテスト：BackgroundWorkerのカウントをリセットする
-            work.Abort()
+            If Thread.CurrentThread IsNot work Then work.Abort()
             ' Reset so that the next start waits for a fresh acknowledgement.
             m_Cansel = False
             If p_CmndMode >= EN_CMNDMODE.TEST Then
@@ -397,6 +397,7 @@ Public Class clsMeasure
             Exit Sub
         Catch ex As Exception
             MessageBox.Show(ex.Message & vbCrLf & ex.ToString)
+            m_Cansel = True
             StopTimer()
         End Try
         timeEndPeriod(1)
@@ -413,6 +414,7 @@ Public Class clsMeasure
         Dim bytNWNo As Byte
         Dim MeasRslt As clsDevice.EN_MEAS_RSLT
         Dim bytSid As Byte
+        Dim blnOwned As Boolean = False
 
         Try
             bytNWNo = CByte(m_Network(intIndex).NWNo)
@@ -429,6 +431,7 @@ Public Class clsMeasure
                 ' The named system mutex lets only one device request run at a time across all
                 ' workers, and across any process using the same name.
                 mtx.WaitOne()
+                blnOwned = True
                 If p_CmndMode = EN_CMNDMODE.TEST Then
                     TestCnt += 1
                     If m_Device(intIndex).Protocol = clsDevice.EN_PROTOCOL.TCPIP Then
@@ -438,6 +441,7 @@ Public Class clsMeasure
                     End If
                 End If
                 MeasRslt = m_Device(intIndex).fncGetMeasVal(bytDid, bytSid, CByte(intChildNum), ChData, m_TimeOut, 0, clsDevice.EN_ERR_MSG.MSG_OFF, m_TimeOut)
+                blnOwned = False
                 mtx.ReleaseMutex()
                 Thread.Sleep(1)
                 ' Only ERR_MEAS is retried. OK, NON_MEAS and ERR_HARD end the attempts at once.
@@ -446,7 +450,7 @@ Public Class clsMeasure
             SetMeasCh(ChData, MeasRslt)
         Catch ex As Exception
             MessageBox.Show(ex.Message & vbCrLf & ex.ToString)
-            mtx.ReleaseMutex()
+            If blnOwned Then mtx.ReleaseMutex()
             StopTimer()
         End Try
     End Sub
