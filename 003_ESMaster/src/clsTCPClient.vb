@@ -216,8 +216,8 @@ Public Class clsTCPClient
 #Region "ポートを閉じる"
     Public Sub PortClose()
 
-        ' Only a connected client is closed. The stream is closed before the client.
-        If objClient.Client IsNot Nothing AndAlso objClient.Connected Then
+        ' A client that is not already closed is closed. The stream is closed before the client.
+        If objClient.Client IsNot Nothing Then
 
             ''ネットストリームを考えている可能性アリ
             If objNetStream IsNot Nothing Then
@@ -336,7 +336,7 @@ Public Class clsTCPClient
                 ''データ受信
                 If .DataAvailable Then
                     lngReadLen = .Read(Buff, 0, Buff.Length)
-                    sRcvBuff = sRcvBuff & System.Text.Encoding.Default.GetString(Buff).Substring(0, lngReadLen)
+                    sRcvBuff = sRcvBuff & System.Text.Encoding.Default.GetString(Buff, 0, lngReadLen)
                 End If
 
                 ''開始文字がある
