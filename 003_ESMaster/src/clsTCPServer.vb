@@ -154,6 +154,7 @@ Public Class clsTCPServer
                 Dim objClient As TcpClient = objServer.AcceptTcpClient()
                 ''クライアントとの通信を行うストリームを取得
                 Dim ns As NetworkStream = objClient.GetStream()
+                bufStr = ""                                 ''受信データ初期化
 
 
                 ''送受信
@@ -207,9 +208,9 @@ Public Class clsTCPServer
 
                 Catch ex1 As Exception
 
+                Finally
+                    objClient.Close()
                 End Try
-
-                objClient.Close()
             Loop
 
         Catch ex As Exception
@@ -249,8 +250,8 @@ Public Class clsTCPServer
             bRes = True
 
         Catch ex As Exception
-            ' The message box is shown on the server thread and blocks it until dismissed.
-            MessageBox.Show(ex.Message & vbCrLf & ex.ToString)
+            ' The error is written to the debug output and the server thread continues.
+            System.Diagnostics.Debug.WriteLine(ex.Message & vbCrLf & ex.ToString)
         End Try
 
         Return bRes  ''戻り値
