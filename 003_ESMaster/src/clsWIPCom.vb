@@ -204,8 +204,8 @@ Public Class clsWIPCom
                 intCHNo = Mid(Replace(strCmdData(1), C_QUESTION, ""), C_CH.Length + 1)
             End If
 
-            ' A channel number above CHNum sends no reply but still returns True.
-            If intCHNo <= m_Measure.CHNum Then
+            ' A channel number outside 1 to CHNum sends no reply but still returns True.
+            If intCHNo >= 1 AndAlso intCHNo <= m_Measure.CHNum Then
                 ' Channel numbers on the wire start at 1, while the index starts at 0.
                 With m_Measure(CInt(intCHNo) - 1)
                     intCHNo = .CHNo
@@ -216,7 +216,7 @@ Public Class clsWIPCom
                     intCoefficient = .Coefficient
                 End With
 
-                strCHInfo = Replace(strCmdData(0) & Space(1) & strCmdData(1), C_QUESTION, Space(1))
+                strCHInfo = strCmdData(0) & Space(1) & Replace(strCmdData(1), C_QUESTION, "") & Space(1)
                 ' DID and SID go out in hex, kind and coefficient in decimal, and the name in
                 ' double quotes. For example, Did 10 and Sid 31 give ":CHINFO CH3 A 1F 2 "Temp"
                 ' 100".
@@ -291,9 +291,9 @@ Public Class clsWIPCom
                 intDevNum = Mid(Replace(strCmdData(1), C_QUESTION, ""), C_DEV.Length + 1)
             End If
 
-            ' With no device list, or a number above its length, no reply is sent and the command
-            ' still succeeds.
-            If Not IsNothing(m_Measure.Device) AndAlso intDevNum <= m_Measure.Device.Length Then
+            ' With no device list, or a number outside 1 to its length, no reply is sent and the
+            ' command still succeeds.
+            If Not IsNothing(m_Measure.Device) AndAlso intDevNum >= 1 AndAlso intDevNum <= m_Measure.Device.Length Then
 
                 With m_Measure.Device(intDevNum - 1)
                     intNWNo = .NWNo                               'ネットワークNo.
@@ -313,7 +313,7 @@ Public Class clsWIPCom
                     strSerialNo = strDevice
                 End If
 
-                strDevInfo = Replace(strCmdData(0) & Space(1) & strCmdData(1), C_QUESTION, Space(1))
+                strDevInfo = strCmdData(0) & Space(1) & Replace(strCmdData(1), C_QUESTION, "") & Space(1)
                 ' Numeric fields are hex, so IP port 502 goes out as "1F6". Fields are separated
                 ' by single spaces.
                 strDevInfo = strDevInfo & Hex(intNWNo) & Space(1) & strDevice & Space(1) & Hex(intFormat) & Space(1) & Hex(intProtocol) & Space(1) & strIPAddress & Space(1) & Hex(intIPPort) & Space(1) & Hex(intUSBPort) & Space(1) & Hex(intCHNum) & Space(1) & strCOMNum & Space(1) & strSerialNo
