@@ -693,8 +693,9 @@ Public Class frmMain
         strLen = Len(e.Label)
 
         ' Len counts characters, so an 8-character label such as "Sensor12" is rejected and the
-        ' node reverts.
-        If strLen > 7 Then
+        ' node reverts, as is one longer than C_WIP_STR_MAX bytes in Shift_JIS, such as seven
+        ' full-width characters.
+        If strLen > 7 OrElse encoding_S.GetByteCount(e.Label) > C_WIP_STR_MAX Then
             e.CancelEdit = True
             Exit Sub
         End If
