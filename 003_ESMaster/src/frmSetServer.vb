@@ -167,6 +167,14 @@ Public Class frmSetServer
 
             sErr = ex.Message
             ShowErr(sender, e, sErr)
+        Catch ex As System.OverflowException
+
+            sErr = String.Format( _
+                                     My.Resources.IDS_MSG_ERR_RANGE, _
+                                     vbCrLf, _
+                                     wMin, _
+                                     wMax)
+            ShowErr(sender, e, sErr)
         Catch ex As System.FormatException
 
             sErr = My.Resources.IDS_MSG_ERR_NUM
