@@ -18,7 +18,7 @@ Public Class TextBoxEx
         Set(ByVal value As String)
             ' Line breaks are inserted when Text is set, using the current width and font, so Get
             ' returns the wrapped text and later resizing does not rewrap it.
-            MyBase.Text = Me.AddNewLineString(value)
+            MyBase.Text = Me.AddNewLineString(If(value, ""))
         End Set
     End Property
 #End Region
