@@ -283,7 +283,7 @@ ErrHandle:
 
         Catch ex As System.Exception
 
-            MessageBox.Show(ex.Message + "\r\n" + ex.ToString)
+            MessageBox.Show(ex.Message + vbCrLf + ex.ToString)
 
         End Try
 
@@ -366,7 +366,7 @@ ErrHandle:
 
         Catch ex As System.Exception
 
-            MessageBox.Show(ex.Message + "\r\n" + ex.ToString)
+            MessageBox.Show(ex.Message + vbCrLf + ex.ToString)
 
         End Try
 
@@ -394,7 +394,7 @@ ErrHandle:
             End If
         Catch ex As System.Exception
 
-            MessageBox.Show(ex.Message + "\r\n" + ex.ToString)
+            MessageBox.Show(ex.Message + vbCrLf + ex.ToString)
 
         End Try
 
@@ -420,7 +420,7 @@ ErrHandle:
             rtn = True
         Catch ex As System.Exception
 
-            MessageBox.Show(ex.Message + "\r\n" + ex.ToString)
+            MessageBox.Show(ex.Message + vbCrLf + ex.ToString)
 
         End Try
 
@@ -561,7 +561,7 @@ ErrHandle:
             rtn = True
         Catch ex As System.Exception
 
-            MessageBox.Show(ex.Message + "\r\n" + ex.ToString)
+            MessageBox.Show(ex.Message + vbCrLf + ex.ToString)
 
         End Try
 
@@ -611,7 +611,7 @@ ErrHandle:
             rtn = True
         Catch ex As System.Exception
 
-            MessageBox.Show(ex.Message + "\r\n" + ex.ToString)
+            MessageBox.Show(ex.Message + vbCrLf + ex.ToString)
 
         End Try
 
@@ -666,7 +666,7 @@ ErrHandle:
             rtn = True
         Catch ex As System.Exception
 
-            MessageBox.Show(ex.Message + "\r\n" + ex.ToString)
+            MessageBox.Show(ex.Message + vbCrLf + ex.ToString)
 
         End Try
 
@@ -716,7 +716,7 @@ ErrHandle:
             rtn = True
         Catch ex As System.Exception
 
-            MessageBox.Show(ex.Message + "\r\n" + ex.ToString)
+            MessageBox.Show(ex.Message + vbCrLf + ex.ToString)
 
         End Try
 
@@ -928,7 +928,7 @@ ErrHandle:
 
         Catch ex As System.Exception
 
-            MessageBox.Show(ex.Message + "\r\n" + ex.ToString)
+            MessageBox.Show(ex.Message + vbCrLf + ex.ToString)
 
         End Try
 

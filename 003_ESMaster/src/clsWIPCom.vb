@@ -149,7 +149,7 @@ Public Class clsWIPCom
         Catch ex As Exception
             ' Errors are shown in a modal box on the calling thread, which blocks until it is
             ' closed. The command then returns False.
-            MessageBox.Show(ex.Message & "\r\n" & ex.ToString)
+            MessageBox.Show(ex.Message & vbCrLf & ex.ToString)
         End Try
 
         Return blnRet
@@ -176,7 +176,7 @@ Public Class clsWIPCom
 
             blnRet = True
         Catch ex As Exception
-            MessageBox.Show(ex.Message & "\r\n" & ex.ToString)
+            MessageBox.Show(ex.Message & vbCrLf & ex.ToString)
         End Try
 
         Return blnRet
@@ -228,7 +228,7 @@ Public Class clsWIPCom
 
             blnRet = True
         Catch ex As Exception
-            MessageBox.Show(ex.Message & "\r\n" & ex.ToString)
+            MessageBox.Show(ex.Message & vbCrLf & ex.ToString)
         End Try
         Return blnRet
 
@@ -257,7 +257,7 @@ Public Class clsWIPCom
 
             blnRet = True
         Catch ex As Exception
-            MessageBox.Show(ex.Message & "\r\n" & ex.ToString)
+            MessageBox.Show(ex.Message & vbCrLf & ex.ToString)
         End Try
 
         Return blnRet
@@ -324,7 +324,7 @@ Public Class clsWIPCom
 
             blnRet = True
         Catch ex As Exception
-            MessageBox.Show(ex.Message & "\r\n" & ex.ToString)
+            MessageBox.Show(ex.Message & vbCrLf & ex.ToString)
         End Try
         Return blnRet
 
@@ -358,7 +358,7 @@ Public Class clsWIPCom
 
             blnRet = True
         Catch ex As Exception
-            MessageBox.Show(ex.Message & "\r\n" & ex.ToString)
+            MessageBox.Show(ex.Message & vbCrLf & ex.ToString)
         End Try
 
         Return blnRet
@@ -392,7 +392,7 @@ Public Class clsWIPCom
 
             blnRet = True
         Catch ex As Exception
-            MessageBox.Show(ex.Message & "\r\n" & ex.ToString)
+            MessageBox.Show(ex.Message & vbCrLf & ex.ToString)
         End Try
 
         Return blnRet
@@ -415,7 +415,7 @@ Public Class clsWIPCom
             End If
             blnRet = True
         Catch ex As Exception
-            MessageBox.Show(ex.Message & "\r\n" & ex.ToString)
+            MessageBox.Show(ex.Message & vbCrLf & ex.ToString)
         End Try
 
         Return blnRet
@@ -440,7 +440,7 @@ Public Class clsWIPCom
 
             blnRet = True
         Catch ex As Exception
-            MessageBox.Show(ex.Message & "\r\n" & ex.ToString)
+            MessageBox.Show(ex.Message & vbCrLf & ex.ToString)
         End Try
 
         Return blnRet
@@ -514,7 +514,7 @@ Public Class clsWIPCom
             End If
             blnRet = True
         Catch ex As Exception
-            MessageBox.Show(ex.Message & "\r\n" & ex.ToString)
+            MessageBox.Show(ex.Message & vbCrLf & ex.ToString)
         End Try
 
         Return blnRet
@@ -549,7 +549,7 @@ Public Class clsWIPCom
 
             blnRet = True
         Catch ex As Exception
-            MessageBox.Show(ex.Message & "\r\n" & ex.ToString)
+            MessageBox.Show(ex.Message & vbCrLf & ex.ToString)
         End Try
 
         Return blnRet
@@ -581,7 +581,7 @@ Public Class clsWIPCom
 
             blnRet = True
         Catch ex As Exception
-            MessageBox.Show(ex.Message & "\r\n" & ex.ToString)
+            MessageBox.Show(ex.Message & vbCrLf & ex.ToString)
         End Try
 
         Return blnRet
@@ -612,7 +612,7 @@ Public Class clsWIPCom
 
             blnRet = True
         Catch ex As Exception
-            MessageBox.Show(ex.Message & "\r\n" & ex.ToString)
+            MessageBox.Show(ex.Message & vbCrLf & ex.ToString)
         End Try
 
         Return blnRet
