@@ -95,9 +95,18 @@ Public Class ESMasterTests
     End Sub
 
     <Fact>
-    Public Sub CommandWithWrongTokenCountGetsNoReplyAndTheServerGoesOn()
+    Public Sub CommandsItCannotServeGetNoReplyAndTheServerGoesOn()
         Assert.Equal("", Esm.Ask("*IDN? X"))
         Assert.Equal("", Esm.Ask(":INFO:CH? X"))
+        Assert.Equal(":INFO:DEV 2", Esm.Ask(":INFO:DEV?"))
+        ' Channel and device numbers start at 1.
+        Esm.Tell(":CHINFO CH0?")
+        Esm.Tell(":DEVINFO DEV0?")
+        ' A command cut off by its client's close does not stick to the next client's command.
+        Using c As New Net.Sockets.TcpClient("127.0.0.1", Esm.Port)
+            c.GetStream().Write(Text.Encoding.ASCII.GetBytes(":INFO"), 0, 5)
+        End Using
+        Threading.Thread.Sleep(200)
         Assert.Equal(":INFO:DEV 2", Esm.Ask(":INFO:DEV?"))
     End Sub
 End Class
