@@ -178,7 +178,7 @@ Public Class clsESCom
             DataSize = 4
         End If
         If DataSize > 0 Then
-            sData += Right("0000" & Hex(Data), DataSize * 2)
+            sData += Right("00000000" & Hex(Data), DataSize * 2)
         End If
 
         ' RsltCmd is set only when the frame is built. On any runtime error the result stays
@@ -283,7 +283,7 @@ ErrHandle:
 
         Catch ex As System.Exception
 
-            MessageBox.Show(ex.Message + "\r\n" + ex.ToString)
+            MessageBox.Show(ex.Message + vbCrLf + ex.ToString)
 
         End Try
 
@@ -366,7 +366,7 @@ ErrHandle:
 
         Catch ex As System.Exception
 
-            MessageBox.Show(ex.Message + "\r\n" + ex.ToString)
+            MessageBox.Show(ex.Message + vbCrLf + ex.ToString)
 
         End Try
 
@@ -394,7 +394,7 @@ ErrHandle:
             End If
         Catch ex As System.Exception
 
-            MessageBox.Show(ex.Message + "\r\n" + ex.ToString)
+            MessageBox.Show(ex.Message + vbCrLf + ex.ToString)
 
         End Try
 
@@ -420,7 +420,7 @@ ErrHandle:
             rtn = True
         Catch ex As System.Exception
 
-            MessageBox.Show(ex.Message + "\r\n" + ex.ToString)
+            MessageBox.Show(ex.Message + vbCrLf + ex.ToString)
 
         End Try
 
@@ -561,7 +561,7 @@ ErrHandle:
             rtn = True
         Catch ex As System.Exception
 
-            MessageBox.Show(ex.Message + "\r\n" + ex.ToString)
+            MessageBox.Show(ex.Message + vbCrLf + ex.ToString)
 
         End Try
 
@@ -611,7 +611,7 @@ ErrHandle:
             rtn = True
         Catch ex As System.Exception
 
-            MessageBox.Show(ex.Message + "\r\n" + ex.ToString)
+            MessageBox.Show(ex.Message + vbCrLf + ex.ToString)
 
         End Try
 
@@ -666,7 +666,7 @@ ErrHandle:
             rtn = True
         Catch ex As System.Exception
 
-            MessageBox.Show(ex.Message + "\r\n" + ex.ToString)
+            MessageBox.Show(ex.Message + vbCrLf + ex.ToString)
 
         End Try
 
@@ -716,7 +716,7 @@ ErrHandle:
             rtn = True
         Catch ex As System.Exception
 
-            MessageBox.Show(ex.Message + "\r\n" + ex.ToString)
+            MessageBox.Show(ex.Message + vbCrLf + ex.ToString)
 
         End Try
 
@@ -805,6 +805,7 @@ ErrHandle:
                 SidTmp = Data(2 + (DEF_NREQ_BLOCKSIZE * i))
 
                 ' A DID from 0x50 to 0x5F turns on reading of the three extra 16-bit values.
+                bNref = False
                 If DEF_OPTION_DID_MIN <= DidTmp And DidTmp <= DEF_OPTION_DID_MAX Then
                     bNref = True
                 End If
@@ -927,7 +928,7 @@ ErrHandle:
 
         Catch ex As System.Exception
 
-            MessageBox.Show(ex.Message + "\r\n" + ex.ToString)
+            MessageBox.Show(ex.Message + vbCrLf + ex.ToString)
 
         End Try
 
