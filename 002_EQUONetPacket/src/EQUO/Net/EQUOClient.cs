@@ -291,14 +291,14 @@ namespace EQUO.Net
                         continue;
                     }
 
-                    // A CR that is not followed by LF is data, so it is written back after the
+                    // A CR that is not followed by LF is data, so it is written back before the
                     // current byte.
-                    recvBuffer.WriteByte(buffer[0]);
                     if (delimitIndex != 0)
                     {
                         //デリミタ途中まで検出後，BUFFERにデリミタと関係がないコードが送られる場合が有る
                         recvBuffer.Write(DELIMITER, 0, delimitIndex);
                     }
+                    recvBuffer.WriteByte(buffer[0]);
                     delimitIndex = 0;
                 }
 
